@@ -835,6 +835,7 @@ internal partial class Module1
         *(float*) ((IntPtr) self + 16) = *(float*) ((IntPtr) source + 16);
         *(float*) ((IntPtr) self + 16 + 4) = *(float*) ((IntPtr) source + 16 + 4);
         *(float*) ((IntPtr) self + 16 + 8) = *(float*) ((IntPtr) source + 16 + 8);
+        // Two arguments: the copying ast(a, b) in Module1.cs, not the clearing ast(self) above.
         ast((ObjVertex*) ((IntPtr) self + 28), (ObjVertex*) ((IntPtr) source + 28));
         *(int*) ((IntPtr) self + 56) = (int) *(ObjTriangle**) ((IntPtr) source + 56);
         return self;
