@@ -20,7 +20,7 @@ Public Class frmLogin
 	    Close()
 		' Cases must match each login entry's UserName exactly; other users leave
 		' startup._selection unchanged.
-		Select Case CType(e.User, String)
+		Select Case e.User
 			Case "'Oscars' Demo"
 				startup._selection = 1
             Case "Panes and List Demo"
