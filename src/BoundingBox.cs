@@ -14,7 +14,7 @@ internal struct BoundingBox
 	/// Copies all six floats, which are two groups of three, one after the other.
 	/// </summary>
 	[SpecialName]
-	public unsafe static void cay(BoundingBox* target, BoundingBox* source)
+	public unsafe static void Assign(BoundingBox* target, BoundingBox* source)
 	{
 		*(float*)((byte*)target) = *(float*)((byte*)source);
 		*(float*)((byte*)target + 4) = *(float*)((byte*)source + 4);

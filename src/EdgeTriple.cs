@@ -11,11 +11,11 @@ using Microsoft.VisualC;
 internal struct EdgeTriple
 {
 	/// <summary>
-	/// Copy assignment for the 60-byte struct, done by bdu.
+	/// Copy assignment for the 60-byte struct, done by InitEdgeTriple.
 	/// </summary>
 	[SpecialName]
-	public unsafe static void cbk(EdgeTriple* target, EdgeTriple* source)
+	public unsafe static void Assign(EdgeTriple* target, EdgeTriple* source)
 	{
-		Module1.bdu(target, source);
+		Module1.InitEdgeTriple(target, source);
 	}
 }

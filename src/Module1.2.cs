@@ -10,7 +10,7 @@ internal partial class Module1
     /// the position word at offset 4.
     /// </summary>
     [return: MarshalAs(UnmanagedType.U1)]
-    internal static unsafe bool ayr(std.cc.const_iterator* self, std.cc.const_iterator* @_Right)
+    internal static unsafe bool IteratorEqual(std.cc.const_iterator* self, std.cc.const_iterator* @_Right)
     {
         uint container = (uint) *(int*) self;
         int hasContainer;
@@ -32,7 +32,7 @@ internal partial class Module1
     /// pass the used end at offset 16. The result is zeroed first so it is defined before the check
     /// can raise.
     /// </summary>
-    internal static unsafe std.bz* ayt(std.cj* self, std.bz* result)
+    internal static unsafe std.bz* Point3VectorBegin(std.cj* self, std.bz* result)
     {
         Point3* pointPtr = (Point3*) *(int*) ((IntPtr) self + 12);
         *(int*) result = 0;
@@ -44,9 +44,9 @@ internal partial class Module1
     }
     
     /// <summary>
-    /// Builds an iterator at the used end at offset 16, with the same ordering check as ayt.
+    /// Builds an iterator at the used end at offset 16, with the same ordering check as Point3VectorBegin.
     /// </summary>
-    internal static unsafe std.bz* ayu(std.cj* self, std.bz* result)
+    internal static unsafe std.bz* Point3VectorEnd(std.cj* self, std.bz* result)
     {
         Point3* pointPtr = (Point3*) *(int*) ((IntPtr) self + 16);
         *(int*) result = 0;
@@ -58,7 +58,7 @@ internal partial class Module1
     }
     
     [return: MarshalAs(UnmanagedType.U1)]
-    internal static unsafe bool ayw(std.cj* self, uint _Capacity)
+    internal static unsafe bool BuyPoint3Storage(std.cj* self, uint _Capacity)
     {
         *(int*) ((IntPtr) self + 12) = 0;
         *(int*) ((IntPtr) self + 16) = 0;
@@ -72,7 +72,7 @@ internal partial class Module1
         // case.
         if (357913941U < _Capacity)
             bal();
-        Point3* pointer = azg((std.eo*) ((IntPtr) self + 8), _Capacity);
+        Point3* pointer = Allocate((std.eo*) ((IntPtr) self + 8), _Capacity);
         *(int*) ((IntPtr) self + 12) = (int) pointer;
         *(int*) ((IntPtr) self + 16) = (int) pointer;
         *(int*) ((IntPtr) self + 20) = (int) _Capacity * 12 + (int) pointer;
@@ -83,7 +83,7 @@ internal partial class Module1
     /// Frees the buffer only when one exists, then clears all three pointers so a second call does
     /// nothing.
     /// </summary>
-    internal static unsafe void ayx(std.cj* self)
+    internal static unsafe void TidyPoint3Vector(std.cj* self)
     {
         uint pointer = (uint) *(int*) ((IntPtr) self + 12);
         if (pointer != 0U)
@@ -97,7 +97,7 @@ internal partial class Module1
     /// Writes *_Val into _Count consecutive 4-byte slots and returns the slot just past them. A
     /// zero count writes nothing and returns _Ptr.
     /// </summary>
-    internal static unsafe DeformableCellFace** aza(
+    internal static unsafe DeformableCellFace** FillDeformableCellFacePointers(
       std.dv* self,
       DeformableCellFace** _Ptr,
       uint _Count,
@@ -118,7 +118,7 @@ internal partial class Module1
         return (DeformableCellFace**) ((IntPtr) _Ptr + (int) (_Count * 4U));
     }
     
-    internal static unsafe std.cb.iterator* azb(std.cb* self, std.cb.iterator* result)
+    internal static unsafe std.cb.iterator* Point3MapEnd(std.cb* self, std.cb.iterator* result)
     {
         *(int*) ((IntPtr) result + 4) = *(int*) ((IntPtr) self + 24);
         *(int*) result = *(int*) self;
@@ -126,11 +126,11 @@ internal partial class Module1
     }
     
     /// <summary>
-    /// Same rule as ayr: the container word must be non-null and shared, and only the position at
+    /// Same rule as IteratorEqual for std.cc: the container word must be non-null and shared, and only the position at
     /// offset 4 decides the result.
     /// </summary>
     [return: MarshalAs(UnmanagedType.U1)]
-    internal static unsafe bool aze(std.cb.const_iterator* self, std.cb.const_iterator* @_Right)
+    internal static unsafe bool IteratorEqual(std.cb.const_iterator* self, std.cb.const_iterator* @_Right)
     {
         uint container = (uint) *(int*) self;
         int hasContainer;
@@ -147,78 +147,78 @@ internal partial class Module1
         return (byte) (*(int*) ((IntPtr) self + 4) == *(int*) ((IntPtr) @_Right + 4) ? 1 : 0) != 0;
     }
     
-    internal static unsafe void azf(std.eo* self, Point3* _Ptr, uint _0) => delete(_Ptr);
+    internal static unsafe void DeallocatePoint3(std.eo* self, Point3* _Ptr, uint _0) => delete(_Ptr);
     
-    internal static unsafe void azj(std.dz* self, DeformableTriangle** _Ptr, uint _0) => delete(_Ptr);
+    internal static unsafe void DeallocateDeformableTrianglePointers(std.dz* self, DeformableTriangle** _Ptr, uint _0) => delete(_Ptr);
     
-    internal static unsafe void azm(std.eb* self, DeformableVertex** _Ptr, uint _0) => delete(_Ptr);
+    internal static unsafe void DeallocateDeformableVertexPointers(std.eb* self, DeformableVertex** _Ptr, uint _0) => delete(_Ptr);
     
-    internal static unsafe void azo(std.ey* self, DeformableMeshDisplayList** _Ptr, uint _0) => delete(_Ptr);
+    internal static unsafe void DeallocateDisplayListPointers(std.ey* self, DeformableMeshDisplayList** _Ptr, uint _0) => delete(_Ptr);
     
-    internal static unsafe void azq(std.ee* self, DigraphNode** _Ptr, uint _0) => delete(_Ptr);
+    internal static unsafe void DeallocateDigraphNodePointers(std.ee* self, DigraphNode** _Ptr, uint _0) => delete(_Ptr);
     
-    internal static unsafe void azt(std.eg* self, DigraphEdge** _Ptr, uint _0) => delete(_Ptr);
+    internal static unsafe void DeallocateDigraphEdgePointers(std.eg* self, DigraphEdge** _Ptr, uint _0) => delete(_Ptr);
     
-    internal static unsafe void azx(std.ei* self, DeformableCell** _Ptr, uint _0) => delete(_Ptr);
+    internal static unsafe void DeallocateDeformableCellPointers(std.ei* self, DeformableCell** _Ptr, uint _0) => delete(_Ptr);
     
-    internal static unsafe void bab(std.ek* self, DeformableSubmesh** _Ptr, uint _0) => delete(_Ptr);
+    internal static unsafe void DeallocateDeformableSubmeshPointers(std.ek* self, DeformableSubmesh** _Ptr, uint _0) => delete(_Ptr);
     
     /// <summary>
-    /// Returns the address of the byte at offset 29, the byte that bbr checks to decide whether a
+    /// Returns the address of the byte at offset 29, the byte that ErasePoint3MapSubtree checks to decide whether a
     /// node may be freed.
     /// </summary>
-    internal static unsafe sbyte* bad(std.et._Node* _Pnode) => (sbyte*) ((IntPtr) _Pnode + 29);
+    internal static unsafe sbyte* Vector3fMapNodeIsNil(std.et._Node* _Pnode) => (sbyte*) ((IntPtr) _Pnode + 29);
     
-    internal static unsafe std.et._Node** bae(std.et._Node* _Pnode) => (std.et._Node**) _Pnode;
+    internal static unsafe std.et._Node** Vector3fMapNodeLeft(std.et._Node* _Pnode) => (std.et._Node**) _Pnode;
     
-    internal static unsafe std.et._Node** baf(std.et._Node* _Pnode) => (std.et._Node**) ((IntPtr) _Pnode + 4);
+    internal static unsafe std.et._Node** Vector3fMapNodeParent(std.et._Node* _Pnode) => (std.et._Node**) ((IntPtr) _Pnode + 4);
     
-    internal static unsafe std.et._Node** bag(std.et._Node* _Pnode) => (std.et._Node**) ((IntPtr) _Pnode + 8);
+    internal static unsafe std.et._Node** Vector3fMapNodeRight(std.et._Node* _Pnode) => (std.et._Node**) ((IntPtr) _Pnode + 8);
     
-    internal static unsafe void baj(std.ez* self, std.et._Node* _Ptr, uint _0) => delete(_Ptr);
+    internal static unsafe void DeallocateVector3fMapNode(std.ez* self, std.et._Node* _Ptr, uint _0) => delete(_Ptr);
     
-    internal static unsafe void bao(std.eq* self, DeformableCellFace** _Ptr, uint _0) => delete(_Ptr);
+    internal static unsafe void DeallocateDeformableCellFacePointers(std.eq* self, DeformableCellFace** _Ptr, uint _0) => delete(_Ptr);
     
-    internal static unsafe sbyte* baq(std.eu._Node* _Pnode) => (sbyte*) ((IntPtr) _Pnode + 29);
+    internal static unsafe sbyte* Point3MapNodeIsNil(std.eu._Node* _Pnode) => (sbyte*) ((IntPtr) _Pnode + 29);
     
-    internal static unsafe std.eu._Node** bar(std.eu._Node* _Pnode) => (std.eu._Node**) _Pnode;
+    internal static unsafe std.eu._Node** Point3MapNodeLeft(std.eu._Node* _Pnode) => (std.eu._Node**) _Pnode;
     
-    internal static unsafe std.eu._Node** bas(std.eu._Node* _Pnode) => (std.eu._Node**) ((IntPtr) _Pnode + 4);
+    internal static unsafe std.eu._Node** Point3MapNodeParent(std.eu._Node* _Pnode) => (std.eu._Node**) ((IntPtr) _Pnode + 4);
     
-    internal static unsafe std.eu._Node** bat(std.eu._Node* _Pnode) => (std.eu._Node**) ((IntPtr) _Pnode + 8);
+    internal static unsafe std.eu._Node** Point3MapNodeRight(std.eu._Node* _Pnode) => (std.eu._Node**) ((IntPtr) _Pnode + 8);
     
-    internal static unsafe Point3* bax(std.ex* _Val) => (Point3*) _Val;
+    internal static unsafe Point3* Point3Key(std.ex* _Val) => (Point3*) _Val;
     
-    internal static unsafe void bay(std.fb* self, std.eu._Node* _Ptr, uint _0) => delete(_Ptr);
+    internal static unsafe void DeallocatePoint3MapNode(std.fb* self, std.eu._Node* _Ptr, uint _0) => delete(_Ptr);
     
     /// <summary>
-    /// Returns the address of the flag byte at offset 28, which bbv sets from _Carg.
+    /// Returns the address of the flag byte at offset 28, which InitPoint3MapNode sets from _Carg.
     /// </summary>
-    internal static unsafe sbyte* bba(std.eu._Node* _Pnode) => (sbyte*) ((IntPtr) _Pnode + 28);
+    internal static unsafe sbyte* Point3MapNodeColor(std.eu._Node* _Pnode) => (sbyte*) ((IntPtr) _Pnode + 28);
     
     /// <summary>
     /// Reads the head pointer stored at offset 24 and returns the address of that head's link at
     /// offset 4.
     /// </summary>
-    internal static unsafe std.eu._Node** bbd(std.cb* self) => (std.eu._Node**) (*(int*) ((IntPtr) self + 24) + 4);
+    internal static unsafe std.eu._Node** Point3MapRootSlot(std.cb* self) => (std.eu._Node**) (*(int*) ((IntPtr) self + 24) + 4);
     
-    internal static unsafe sbyte* bbi(std.et._Node* _Pnode) => (sbyte*) ((IntPtr) _Pnode + 28);
+    internal static unsafe sbyte* Vector3fMapNodeColor(std.et._Node* _Pnode) => (sbyte*) ((IntPtr) _Pnode + 28);
     
-    internal static unsafe std.et._Node* bbp(std.cc.const_iterator* self) => (std.et._Node*) *(int*) ((IntPtr) self + 4);
+    internal static unsafe std.et._Node* Vector3fMapIteratorNode(std.cc.const_iterator* self) => (std.et._Node*) *(int*) ((IntPtr) self + 4);
     
     /// <summary>
     /// Frees a subtree. It recurses into the link at offset 8 and follows the link at offset 0 in a
     /// loop, so recursion depth follows only one side of the tree. A node whose byte at offset 29
     /// is nonzero ends the walk and is never freed.
     /// </summary>
-    internal static unsafe void bbr(std.cb* self, std.eu._Node* _Rootnode)
+    internal static unsafe void ErasePoint3MapSubtree(std.cb* self, std.eu._Node* _Rootnode)
     {
         std.eu._Node* node = _Rootnode;
         if ((int) *((sbyte*) _Rootnode + 29) == 0)
         {
             do
             {
-                bbr(self, (std.eu._Node*) *(int*) ((IntPtr) node + 8));
+                ErasePoint3MapSubtree(self, (std.eu._Node*) *(int*) ((IntPtr) node + 8));
                 // The next link must be read before the current node is deleted, because the
                 // node's memory is gone after delete.
                 node = (std.eu._Node*) *(int*) node;
@@ -231,10 +231,10 @@ internal partial class Module1
     
     /// <summary>
     /// Node layout: links at offsets 0, 4 and 8, a 16-byte value starting at 12, a flag byte at 28
-    /// from _Carg, and a byte at 29. That byte is cleared here, and bbr treats zero there as a node
+    /// from _Carg, and a byte at 29. That byte is cleared here, and ErasePoint3MapSubtree treats zero there as a node
     /// it may free.
     /// </summary>
-    internal static unsafe std.eu._Node* bbv(
+    internal static unsafe std.eu._Node* InitPoint3MapNode(
       std.eu._Node* self,
       std.eu._Node* @_Larg,
       std.eu._Node* @_Parg,
@@ -246,16 +246,16 @@ internal partial class Module1
         *(int*) ((IntPtr) self + 4) = (int) @_Parg;
         *(int*) ((IntPtr) self + 8) = (int) @_Rarg;
         std.ex* nodeValue = (std.ex*) ((IntPtr) self + 12);
-        // byk fills the first 12 bytes of the value, and the float at value offset 12 is copied
+        // InitPoint3 fills the first 12 bytes of the value, and the float at value offset 12 is copied
         // separately on the next line.
-        byk((Point3*) nodeValue, (Point3*) @_Val);
+        InitPoint3((Point3*) nodeValue, (Point3*) @_Val);
         *(float*) ((IntPtr) nodeValue + 12) = *(float*) ((IntPtr) @_Val + 12);
         *((sbyte*) self + 28) = _Carg;
         *((sbyte*) self + 29) = (sbyte) 0;
         return self;
     }
     
-    internal static unsafe std.fc* bbw(std.fc* self, std.ds* @_Right)
+    internal static unsafe std.fc* CopyVector3fMapValue(std.fc* self, std.ds* @_Right)
     {
         *(float*) self = *(float*) @_Right;
         *(float*) ((IntPtr) self + 4) = *(float*) ((IntPtr) @_Right + 4);
@@ -264,7 +264,7 @@ internal partial class Module1
         return self;
     }
     
-    internal static unsafe DeformableTriangle** bcd(
+    internal static unsafe DeformableTriangle** CopyDeformableTrianglePointersInto(
       std.cx* self,
       DeformableTriangle** @_First,
       DeformableTriangle** _Last,
@@ -281,7 +281,7 @@ internal partial class Module1
         return (DeformableTriangle**) end;
     }
     
-    internal static unsafe DeformableTriangle** bce(
+    internal static unsafe DeformableTriangle** CopyDeformableTrianglePointersBackward(
       DeformableTriangle** @_First,
       DeformableTriangle** _Last,
       DeformableTriangle** _Dest)
@@ -298,7 +298,7 @@ internal partial class Module1
         return destinationPtr;
     }
     
-    internal static unsafe DeformableCell** bcf(
+    internal static unsafe DeformableCell** CopyDeformableCellPointersInto(
       std.dj* self,
       DeformableCell** @_First,
       DeformableCell** _Last,
@@ -312,7 +312,7 @@ internal partial class Module1
         return (DeformableCell**) end;
     }
     
-    internal static unsafe DeformableCell** bcg(
+    internal static unsafe DeformableCell** CopyDeformableCellPointersBackward(
       DeformableCell** @_First,
       DeformableCell** _Last,
       DeformableCell** _Dest)
@@ -327,7 +327,7 @@ internal partial class Module1
         return destinationPtr;
     }
     
-    internal static unsafe DeformableSubmesh** bch(
+    internal static unsafe DeformableSubmesh** CopyDeformableSubmeshPointersInto(
       std.dl* self,
       DeformableSubmesh** @_First,
       DeformableSubmesh** _Last,
@@ -341,7 +341,7 @@ internal partial class Module1
         return (DeformableSubmesh**) end;
     }
     
-    internal static unsafe DeformableSubmesh** bci(
+    internal static unsafe DeformableSubmesh** CopyDeformableSubmeshPointersBackward(
       DeformableSubmesh** @_First,
       DeformableSubmesh** _Last,
       DeformableSubmesh** _Dest)
@@ -361,7 +361,7 @@ internal partial class Module1
     /// range returns at once. _Last must be reachable in 12-byte steps from _First, or the loop
     /// does not stop.
     /// </summary>
-    internal static unsafe void bck(Point3* @_First, Point3* _Last, Point3* _Val)
+    internal static unsafe void FillPoint3(Point3* @_First, Point3* _Last, Point3* _Val)
     {
         Point3* pointPtr = @_First;
         if ((IntPtr) @_First == (IntPtr) _Last)
@@ -378,7 +378,7 @@ internal partial class Module1
         while ((IntPtr) pointPtr != (IntPtr) _Last);
     }
     
-    internal static unsafe DeformableCellFace** bcm(
+    internal static unsafe DeformableCellFace** CopyDeformableCellFacePointersInto(
       std.dv* self,
       DeformableCellFace** @_First,
       DeformableCellFace** _Last,
@@ -392,7 +392,7 @@ internal partial class Module1
         return (DeformableCellFace**) end;
     }
     
-    internal static unsafe DeformableCellFace** bcn(
+    internal static unsafe DeformableCellFace** CopyDeformableCellFacePointersBackward(
       DeformableCellFace** @_First,
       DeformableCellFace** _Last,
       DeformableCellFace** _Dest)
@@ -410,7 +410,7 @@ internal partial class Module1
     /// <summary>
     /// Swapping a byte with itself is skipped, so the same address may be passed twice.
     /// </summary>
-    internal static unsafe void bco(sbyte* _Left, sbyte* _Right)
+    internal static unsafe void SwapByte(sbyte* _Left, sbyte* _Right)
     {
         if ((IntPtr) _Left == (IntPtr) _Right)
             return;
@@ -421,9 +421,9 @@ internal partial class Module1
     
     /// <summary>
     /// Copies *_Val into the slot at _Ptr. A null slot is skipped. The flag is set after each path
-    /// completes, so the finally block calls the two-argument delete only if byk throws.
+    /// completes, so the finally block calls the two-argument delete only if InitPoint3 throws.
     /// </summary>
-    internal static unsafe void bcs(std.eo* self, Point3* @_Ptr, Point3* _Val)
+    internal static unsafe void ConstructPoint3(std.eo* self, Point3* @_Ptr, Point3* _Val)
     {
         void* place = (void*) @_Ptr;
         Point3* pointPtr = @_Ptr;
@@ -435,7 +435,7 @@ internal partial class Module1
                 constructed = true;
                 return;
             }
-            byk(@_Ptr, _Val);
+            InitPoint3(@_Ptr, _Val);
             constructed = true;
         }
         finally
@@ -445,7 +445,7 @@ internal partial class Module1
         }
     }
     
-    internal static unsafe Point3* bcu(
+    internal static unsafe Point3* CopyPoint3Backward(
       Point3* @_First,
       Point3* _Last,
       Point3* _Dest,
@@ -490,7 +490,7 @@ internal partial class Module1
     /// Exact component equality with no tolerance; a NaN component never compares equal.
     /// </summary>
     [return: MarshalAs(UnmanagedType.U1)]
-    internal static unsafe bool bdf(Vector3f* self, Vector3f* rkVector)
+    internal static unsafe bool Vector3fEqual(Vector3f* self, Vector3f* rkVector)
     {
         int equal;
         if ((double) *(float*) self == (double) *(float*) rkVector && (double) *(float*) ((IntPtr) self + 4) == (double) *(float*) ((IntPtr) rkVector + 4) && (double) *(float*) ((IntPtr) self + 8) == (double) *(float*) ((IntPtr) rkVector + 8))
@@ -504,7 +504,7 @@ internal partial class Module1
         return (byte) equal != 0;
     }
     
-    internal static unsafe Vector3f* bdg(Vector3f* self, Vector3f* rkVector)
+    internal static unsafe Vector3f* MultiplyVector3fInPlace(Vector3f* self, Vector3f* rkVector)
     {
         *(float*) self = (float) ((double) *(float*) rkVector * (double) *(float*) self);
         *(float*) ((IntPtr) self + 4) = (float) ((double) *(float*) ((IntPtr) rkVector + 4) * (double) *(float*) ((IntPtr) self + 4));
@@ -512,7 +512,7 @@ internal partial class Module1
         return self;
     }
     
-    internal static unsafe float bdh(Vector3f* self)
+    internal static unsafe float Vector3fLength(Vector3f* self)
     {
         double y = (double) *(float*) ((IntPtr) self + 4);
         float x = *(float*) self;
@@ -527,7 +527,7 @@ internal partial class Module1
     /// has length 5 and becomes (0.6, 0.8, 0). A length of 1e-8 or less leaves the vector
     /// unchanged, which avoids dividing by almost zero.
     /// </summary>
-    internal static unsafe float bdi(Vector3f* self)
+    internal static unsafe float NormalizeVector3f(Vector3f* self)
     {
         double y = (double) *(float*) ((IntPtr) self + 4);
         float x = *(float*) self;
@@ -548,7 +548,7 @@ internal partial class Module1
     /// the comparison moves to the next component.
     /// </summary>
     [return: MarshalAs(UnmanagedType.U1)]
-    internal static unsafe bool bdj(Vector3f* self, Vector3f* r)
+    internal static unsafe bool Vector3fLessThan(Vector3f* self, Vector3f* r)
     {
         if ((double) *(float*) self < (double) *(float*) r)
             return true;
@@ -563,7 +563,7 @@ internal partial class Module1
         return (double) *(float*) zPtr < (double) *(float*) vector3fPtr;
     }
     
-    internal static unsafe Vector2f* bdk(Vector2f* self, float fX, float fY)
+    internal static unsafe Vector2f* InitVector2f(Vector2f* self, float fX, float fY)
     {
         *(float*) self = fX;
         *(float*) ((IntPtr) self + 4) = fY;
@@ -574,7 +574,7 @@ internal partial class Module1
     /// Divides by multiplying with the reciprocal of fScalar. A zero scalar gives infinite or NaN
     /// components rather than an exception.
     /// </summary>
-    internal static unsafe Vector2f* bdl(Vector2f* self, Vector2f* result, float fScalar)
+    internal static unsafe Vector2f* DivideVector2f(Vector2f* self, Vector2f* result, float fScalar)
     {
         float inverse = (float) (1.0 / (double) fScalar);
         *(float*) result = (float) ((double) *(float*) self * (double) inverse);
@@ -586,7 +586,7 @@ internal partial class Module1
     /// Exact equality of all four float channels at offsets 0, 4, 8 and 12.
     /// </summary>
     [return: MarshalAs(UnmanagedType.U1)]
-    internal static unsafe bool bdm(Color* self, Color* c)
+    internal static unsafe bool ColorEqual(Color* self, Color* c)
     {
         int equal;
         if ((double) *(float*) self == (double) *(float*) c && (double) *(float*) ((IntPtr) self + 4) == (double) *(float*) ((IntPtr) c + 4) && (double) *(float*) ((IntPtr) self + 8) == (double) *(float*) ((IntPtr) c + 8) && (double) *(float*) ((IntPtr) self + 12) == (double) *(float*) ((IntPtr) c + 12))
@@ -605,10 +605,10 @@ internal partial class Module1
     /// field at 68 (compared by bys) all match. The &amp;&amp; chain stops at the first mismatch.
     /// </summary>
     [return: MarshalAs(UnmanagedType.U1)]
-    internal static unsafe bool bdo(Material* self, Material* r)
+    internal static unsafe bool MaterialEqual(Material* self, Material* r)
     {
         int equal;
-        if (bdm((Color*) self, (Color*) r) && bdm((Color*) ((IntPtr) self + 16), (Color*) ((IntPtr) r + 16)) && bdm((Color*) ((IntPtr) self + 32), (Color*) ((IntPtr) r + 32)) && bdm((Color*) ((IntPtr) self + 48), (Color*) ((IntPtr) r + 48)) && (double) *(float*) ((IntPtr) self + 64) == (double) *(float*) ((IntPtr) r + 64) && bys((std.at*) ((IntPtr) self + 68), (std.at*) ((IntPtr) r + 68)))
+        if (ColorEqual((Color*) self, (Color*) r) && ColorEqual((Color*) ((IntPtr) self + 16), (Color*) ((IntPtr) r + 16)) && ColorEqual((Color*) ((IntPtr) self + 32), (Color*) ((IntPtr) r + 32)) && ColorEqual((Color*) ((IntPtr) self + 48), (Color*) ((IntPtr) r + 48)) && (double) *(float*) ((IntPtr) self + 64) == (double) *(float*) ((IntPtr) r + 64) && bys((std.at*) ((IntPtr) self + 68), (std.at*) ((IntPtr) r + 68)))
         {
             equal = 1;
         }
@@ -624,7 +624,7 @@ internal partial class Module1
     /// vertices that differ only there compare equal.
     /// </summary>
     [return: MarshalAs(UnmanagedType.U1)]
-    internal static unsafe bool bdp(ObjVertex* self, ObjVertex* r)
+    internal static unsafe bool ObjVertexEqual(ObjVertex* self, ObjVertex* r)
     {
         int equal;
         if ((double) *(float*) ((IntPtr) self + 4) == (double) *(float*) ((IntPtr) r + 4) && (double) *(float*) ((IntPtr) self + 4 + 4) == (double) *(float*) ((IntPtr) r + 4 + 4) && (double) *(float*) ((IntPtr) self + 4 + 8) == (double) *(float*) ((IntPtr) r + 4 + 8))
@@ -655,10 +655,10 @@ internal partial class Module1
     }
     
     /// <summary>
-    /// The exact negation of bdp over the same fields.
+    /// The exact negation of ObjVertexEqual over the same fields.
     /// </summary>
     [return: MarshalAs(UnmanagedType.U1)]
-    internal static unsafe bool bdq(ObjVertex* self, ObjVertex* r)
+    internal static unsafe bool ObjVertexNotEqual(ObjVertex* self, ObjVertex* r)
     {
         int firstDiffers;
         if ((double) *(float*) ((IntPtr) self + 4) == (double) *(float*) ((IntPtr) r + 4) && (double) *(float*) ((IntPtr) self + 4 + 4) == (double) *(float*) ((IntPtr) r + 4 + 4) && (double) *(float*) ((IntPtr) self + 4 + 8) == (double) *(float*) ((IntPtr) r + 4 + 8))
@@ -702,7 +702,7 @@ internal partial class Module1
     /// not consulted.
     /// </summary>
     [return: MarshalAs(UnmanagedType.U1)]
-    internal static unsafe bool bdr(EdgeTriple* self, EdgeTriple* r)
+    internal static unsafe bool EdgeTripleLess(EdgeTriple* self, EdgeTriple* r)
     {
         uint leftFirst = (uint) *(int*) self;
         uint rightFirst = (uint) *(int*) r;
@@ -722,10 +722,10 @@ internal partial class Module1
     }
     
     /// <summary>
-    /// Mirror of bdr that uses greater-than at each key, in the same key order.
+    /// Mirror of EdgeTripleLess that uses greater-than at each key, in the same key order.
     /// </summary>
     [return: MarshalAs(UnmanagedType.U1)]
-    internal static unsafe bool bds(EdgeTriple* self, EdgeTriple* r)
+    internal static unsafe bool EdgeTripleGreater(EdgeTriple* self, EdgeTriple* r)
     {
         uint leftFirst = (uint) *(int*) self;
         uint rightFirst = (uint) *(int*) r;
@@ -745,15 +745,15 @@ internal partial class Module1
     }
     
     /// <summary>
-    /// Equality uses bdp on both endpoints, which ignores their int words at offsets 0 and 28, plus
-    /// the pointer at 56. It can therefore treat two edges as equal even when bdr orders them
+    /// Equality uses ObjVertexEqual on both endpoints, which ignores their int words at offsets 0 and 28, plus
+    /// the pointer at 56. It can therefore treat two edges as equal even when EdgeTripleLess orders them
     /// apart.
     /// </summary>
     [return: MarshalAs(UnmanagedType.U1)]
-    internal static unsafe bool bdt(EdgeTriple* self, EdgeTriple* r)
+    internal static unsafe bool EdgeTripleEqual(EdgeTriple* self, EdgeTriple* r)
     {
         int equal;
-        if (bdp((ObjVertex*) self, (ObjVertex*) r) && bdp((ObjVertex*) ((IntPtr) self + 28), (ObjVertex*) ((IntPtr) r + 28)) && *(int*) ((IntPtr) self + 56) == *(int*) ((IntPtr) r + 56))
+        if (ObjVertexEqual((ObjVertex*) self, (ObjVertex*) r) && ObjVertexEqual((ObjVertex*) ((IntPtr) self + 28), (ObjVertex*) ((IntPtr) r + 28)) && *(int*) ((IntPtr) self + 56) == *(int*) ((IntPtr) r + 56))
         {
             equal = 1;
         }
@@ -764,7 +764,7 @@ internal partial class Module1
         return (byte) equal != 0;
     }
     
-    internal static unsafe EdgeTriple* bdu(
+    internal static unsafe EdgeTriple* InitEdgeTriple(
       EdgeTriple* self,
       ObjVertex* v0,
       ObjVertex* v1,
@@ -797,9 +797,9 @@ internal partial class Module1
     /// <summary>
     /// Only the field at offset 68 needs teardown; the colours and float are plain data.
     /// </summary>
-    internal static unsafe void bdy(Material* self) => bxq((std.at*) ((IntPtr) self + 68));
+    internal static unsafe void DestroyMaterial(Material* self) => DestroyString((std.at*) ((IntPtr) self + 68));
     
-    internal static unsafe ObjVertex* bed(ObjVertex* self, ObjVertex* source)
+    internal static unsafe ObjVertex* AssignObjVertex(ObjVertex* self, ObjVertex* source)
     {
         *(int*) self = *(int*) source;
         *(float*) ((IntPtr) self + 4) = *(float*) ((IntPtr) source + 4);
@@ -814,7 +814,7 @@ internal partial class Module1
     /// <summary>
     /// Clears the two float triples and leaves the int at offset 0 as it was.
     /// </summary>
-    internal static unsafe ObjVertex* ast(ObjVertex* self)
+    internal static unsafe ObjVertex* InitObjVertex(ObjVertex* self)
     {
         *(float*) ((IntPtr) self + 4) = 0.0f;
         *(float*) ((IntPtr) self + 4 + 4) = 0.0f;
@@ -826,7 +826,7 @@ internal partial class Module1
     }
 
     [System.Runtime.CompilerServices.SpecialName]
-    internal static unsafe EdgeTriple* bdu(EdgeTriple* self, EdgeTriple* source)
+    internal static unsafe EdgeTriple* InitEdgeTriple(EdgeTriple* self, EdgeTriple* source)
     {
         *(int*) self = *(int*) source;
         *(float*) ((IntPtr) self + 4) = *(float*) ((IntPtr) source + 4);
@@ -835,17 +835,17 @@ internal partial class Module1
         *(float*) ((IntPtr) self + 16) = *(float*) ((IntPtr) source + 16);
         *(float*) ((IntPtr) self + 16 + 4) = *(float*) ((IntPtr) source + 16 + 4);
         *(float*) ((IntPtr) self + 16 + 8) = *(float*) ((IntPtr) source + 16 + 8);
-        // Two arguments: the copying ast(a, b) in Module1.cs, not the clearing ast(self) above.
-        ast((ObjVertex*) ((IntPtr) self + 28), (ObjVertex*) ((IntPtr) source + 28));
+        // Two arguments: the copying InitObjVertex(a, b) in Module1.cs, not the clearing InitObjVertex(self) above.
+        InitObjVertex((ObjVertex*) ((IntPtr) self + 28), (ObjVertex*) ((IntPtr) source + 28));
         *(int*) ((IntPtr) self + 56) = (int) *(ObjTriangle**) ((IntPtr) source + 56);
         return self;
     }
     
     /// <summary>
-    /// Field-by-field copy: the first endpoint is written inline, the second through bed, then the
+    /// Field-by-field copy: the first endpoint is written inline, the second through AssignObjVertex, then the
     /// pointer at 56.
     /// </summary>
-    internal static unsafe EdgeTriple* bel(EdgeTriple* self, EdgeTriple* source)
+    internal static unsafe EdgeTriple* AssignEdgeTriple(EdgeTriple* self, EdgeTriple* source)
     {
         *(int*) self = *(int*) source;
         *(float*) ((IntPtr) self + 4) = *(float*) ((IntPtr) source + 4);
@@ -854,7 +854,7 @@ internal partial class Module1
         *(float*) ((IntPtr) self + 16) = *(float*) ((IntPtr) source + 16);
         *(float*) ((IntPtr) self + 16 + 4) = *(float*) ((IntPtr) source + 16 + 4);
         *(float*) ((IntPtr) self + 16 + 8) = *(float*) ((IntPtr) source + 16 + 8);
-        bed((ObjVertex*) ((IntPtr) self + 28), (ObjVertex*) ((IntPtr) source + 28));
+        AssignObjVertex((ObjVertex*) ((IntPtr) self + 28), (ObjVertex*) ((IntPtr) source + 28));
         *(int*) ((IntPtr) self + 56) = (int) *(ObjTriangle**) ((IntPtr) source + 56);
         return self;
     }
@@ -863,7 +863,7 @@ internal partial class Module1
     /// Zeroes every float field and the byte at 124. The words at offsets 0 and 28 are left
     /// unchanged.
     /// </summary>
-    internal static unsafe ObjTriangle* beo(ObjTriangle* self)
+    internal static unsafe ObjTriangle* InitObjTriangle(ObjTriangle* self)
     {
         *(float*) ((IntPtr) self + 4) = 0.0f;
         *(float*) ((IntPtr) self + 4 + 4) = 0.0f;

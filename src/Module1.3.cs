@@ -16,10 +16,10 @@ internal partial class Module1
             // The byte distance is divided by the 28-byte element size; for example, 84 bytes
             // gives 3 vertices.
             int count = (rightLast - rightFirst) / 28;
-            // An empty source clears this array through bgi instead of copying.
+            // An empty source clears this array through ClearVector instead of copying.
             if (count == 0)
             {
-                bgi(self);
+                ClearVector(self);
             }
             else
             {
@@ -29,7 +29,7 @@ internal partial class Module1
                 // last pointer moves back to first + count * 28, dropping any surplus.
                 if ((uint)count <= (uint)mySize)
                 {
-                    bko((ObjVertex*)rightFirst, (ObjVertex*)rightLast, (ObjVertex*)myFirst);
+                    CopyVertices((ObjVertex*)rightFirst, (ObjVertex*)rightLast, (ObjVertex*)myFirst);
                     *(int*)((byte*)self + 16) = (*(int*)((byte*)_Right + 16) - *(int*)((byte*)_Right + 12)) / 28 * 28 + *(int*)((byte*)self + 12);
                 }
                 else
@@ -46,8 +46,8 @@ internal partial class Module1
                         // and 5 incoming, mid is source + 84 bytes; 3 are copied over and 2 are
                         // appended.
                         ObjVertex* mid = (ObjVertex*)(mySize * 28 + source);
-                        bko((ObjVertex*)source, mid, (ObjVertex*)myFirst);
-                        *(int*)((byte*)self + 16) = (int)bkp(self, mid, (ObjVertex*)(*(int*)((byte*)_Right + 16)), (ObjVertex*)(*(int*)((byte*)self + 16)));
+                        CopyVertices((ObjVertex*)source, mid, (ObjVertex*)myFirst);
+                        *(int*)((byte*)self + 16) = (int)CopyVerticesInto(self, mid, (ObjVertex*)(*(int*)((byte*)_Right + 16)), (ObjVertex*)(*(int*)((byte*)self + 16)));
                     }
                     else
                     {
@@ -62,7 +62,7 @@ internal partial class Module1
                         // last pointer is written only when an allocation actually happened.
                         if (BuyVertexStorage(self, newCount))
                         {
-                            *(int*)((byte*)self + 16) = (int)bkp(self, (ObjVertex*)(*(int*)((byte*)_Right + 12)), (ObjVertex*)(*(int*)((byte*)_Right + 16)), (ObjVertex*)(*(int*)((byte*)self + 12)));
+                            *(int*)((byte*)self + 16) = (int)CopyVerticesInto(self, (ObjVertex*)(*(int*)((byte*)_Right + 12)), (ObjVertex*)(*(int*)((byte*)_Right + 16)), (ObjVertex*)(*(int*)((byte*)self + 12)));
                         }
                     }
                 }
@@ -100,7 +100,7 @@ internal partial class Module1
             int count = (rightLast - rightFirst) >> 2;
             if (count == 0)
             {
-                bgo(self);
+                ClearVector(self);
             }
             else
             {
@@ -294,7 +294,7 @@ internal partial class Module1
         {
             bhr();
         }
-        ObjVertex* storage = bhs((std.gp*)((byte*)self + 8), _Capacity);
+        ObjVertex* storage = Allocate((std.gp*)((byte*)self + 8), _Capacity);
         *(int*)((byte*)self + 12) = (int)storage;
         *(int*)((byte*)self + 16) = (int)storage;
         *(int*)((byte*)self + 20) = (int)((byte*)storage + (int)_Capacity * 28);
@@ -337,7 +337,7 @@ internal partial class Module1
         {
             bhv();
         }
-        ObjTriangle** storage = bhw((std.gr*)((byte*)self + 8), _Capacity);
+        ObjTriangle** storage = Allocate((std.gr*)((byte*)self + 8), _Capacity);
         *(int*)((byte*)self + 12) = (int)storage;
         *(int*)((byte*)self + 16) = (int)storage;
         *(int*)((byte*)self + 20) = (int)((byte*)storage + (int)_Capacity * 4);
@@ -391,7 +391,7 @@ internal partial class Module1
     [return: MarshalAs(UnmanagedType.U1)]
     internal static unsafe bool Vector3fLess(std.ce* self, Vector3f* _Left, Vector3f* _Right)
     {
-        return bdj(_Left, _Right);
+        return Vector3fLessThan(_Left, _Right);
     }
 
     [return: MarshalAs(UnmanagedType.U1)]
@@ -700,7 +700,7 @@ internal partial class Module1
 
     internal static unsafe EdgeTriple* CopyEdgeTriplesBackward(EdgeTriple* _First, EdgeTriple* _Last, EdgeTriple* _Dest)
     {
-        // Each 60-byte record is copied through bel rather than raw bytes, walking backward to
+        // Each 60-byte record is copied through AssignEdgeTriple rather than raw bytes, walking backward to
         // allow overlap toward higher addresses.
         EdgeTriple* start = (EdgeTriple*)((byte*)_Dest - ((byte*)_Last - (byte*)_First) / 60 * 60);
         byte* source = (byte*)_Last;
@@ -709,7 +709,7 @@ internal partial class Module1
         {
             source -= 60;
             dest -= 60;
-            bel((EdgeTriple*)dest, (EdgeTriple*)source);
+            AssignEdgeTriple((EdgeTriple*)dest, (EdgeTriple*)source);
         }
         return start;
     }
@@ -788,7 +788,7 @@ internal partial class Module1
         {
             if (_Ptr != null)
             {
-                bdu(_Ptr, _Val);
+                InitEdgeTriple(_Ptr, _Val);
             }
             constructed = true;
         }
@@ -873,15 +873,15 @@ internal partial class Module1
             uint step = (uint)((count + 1) / 8);
             int twoSteps = (int)step * 120;
             int oneStep = (int)step * 60;
-            bmc(_First, (EdgeTriple*)((byte*)_First + oneStep), (EdgeTriple*)((byte*)_First + twoSteps));
-            bmc((EdgeTriple*)((byte*)_Mid - oneStep), _Mid, (EdgeTriple*)((byte*)_Mid + oneStep));
+            MedianOfThreeEdgeTriples(_First, (EdgeTriple*)((byte*)_First + oneStep), (EdgeTriple*)((byte*)_First + twoSteps));
+            MedianOfThreeEdgeTriples((EdgeTriple*)((byte*)_Mid - oneStep), _Mid, (EdgeTriple*)((byte*)_Mid + oneStep));
             EdgeTriple* upper = (EdgeTriple*)((byte*)_Last - oneStep);
-            bmc((EdgeTriple*)((byte*)_Last - twoSteps), upper, _Last);
-            bmc((EdgeTriple*)((byte*)_First + oneStep), _Mid, upper);
+            MedianOfThreeEdgeTriples((EdgeTriple*)((byte*)_Last - twoSteps), upper, _Last);
+            MedianOfThreeEdgeTriples((EdgeTriple*)((byte*)_First + oneStep), _Mid, upper);
         }
         else
         {
-            bmc(_First, _Mid, _Last);
+            MedianOfThreeEdgeTriples(_First, _Mid, _Last);
         }
     }
 
@@ -903,7 +903,7 @@ internal partial class Module1
     }
 
     /// <summary>
-    /// Sifts _Val up from the hole toward _Top, moving each parent down while bdr holds for parent
+    /// Sifts _Val up from the hole toward _Top, moving each parent down while EdgeTripleLess holds for parent
     /// and value, and then stores _Val in the final hole.
     /// </summary>
     internal static unsafe void PushHeapEdgeTriple(EdgeTriple* _First, int _Hole, int _Top, EdgeTriple* _Val)
@@ -913,15 +913,15 @@ internal partial class Module1
         while (_Top < _Hole)
         {
             EdgeTriple* candidate = (EdgeTriple*)((byte*)_First + parent * 60);
-            if (!bdr(candidate, _Val))
+            if (!EdgeTripleLess(candidate, _Val))
             {
                 break;
             }
-            bel((EdgeTriple*)((byte*)_First + _Hole * 60), candidate);
+            AssignEdgeTriple((EdgeTriple*)((byte*)_First + _Hole * 60), candidate);
             _Hole = parent;
             parent = (parent - 1) / 2;
         }
-        bel((EdgeTriple*)((byte*)_First + _Hole * 60), _Val);
+        AssignEdgeTriple((EdgeTriple*)((byte*)_First + _Hole * 60), _Val);
     }
 
     internal static unsafe tm* LocalTime(long* _Time)

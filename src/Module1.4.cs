@@ -183,7 +183,7 @@ internal partial class Module1
 	/// multiplications. A negative exponent returns the reciprocal. For example, _X=2 and _Y=-3
 	/// gives 1/8.
 	/// </summary>
-	internal static double bmt(double _X, int _Y)
+	internal static double PowerInt(double _X, int _Y)
 	{
 		uint exponent;
 		if (_Y >= 0)
@@ -227,27 +227,27 @@ internal partial class Module1
 		return result;
 	}
 
-	internal unsafe static int bnf(std.at* val)
+	internal unsafe static int StringToInt(std.at* val)
 	{
 		return atoi(byo(val));
 	}
 
-	internal unsafe static double bng(std.at* val)
+	internal unsafe static double StringToDouble(std.at* val)
 	{
 		return atof(byo(val));
 	}
 
-	internal unsafe static float bnh(std.at* val)
+	internal unsafe static float StringToFloat(std.at* val)
 	{
 		return (float)atof(byo(val));
 	}
 
-	internal unsafe static void bnn(std.jw* self)
+	internal unsafe static void DeleteOwnedBlock(std.jw* self)
 	{
 		delete(*(void**)self);
 	}
 
-	internal unsafe static void bno(std.jy* self)
+	internal unsafe static void DeleteOwnedBlock(std.jy* self)
 	{
 		delete(*(void**)self);
 	}
@@ -256,7 +256,7 @@ internal partial class Module1
 	/// Returns an iterator to the first element, as a container word at offset 0 and a pointer at
 	/// offset 4. The range check fires when the begin pointer lies past the end pointer.
 	/// </summary>
-	internal unsafe static std.jr* bnp(std.js* self, std.jr* result)
+	internal unsafe static std.jr* StringVectorBegin(std.js* self, std.jr* result)
 	{
 		std.at* first = *(std.at**)((nint)self + 12);
 		*(int*)result = 0;
@@ -269,7 +269,7 @@ internal partial class Module1
 		return result;
 	}
 
-	internal unsafe static std.jr* bnq(std.js* self, std.jr* result)
+	internal unsafe static std.jr* StringVectorEnd(std.js* self, std.jr* result)
 	{
 		std.at* last = *(std.at**)((nint)self + 16);
 		*(int*)result = 0;
@@ -287,7 +287,7 @@ internal partial class Module1
 	/// vector empty when the capacity is zero.
 	/// </summary>
 	[return: MarshalAs(UnmanagedType.U1)]
-	internal unsafe static bool bns(std.js* self, uint _Capacity)
+	internal unsafe static bool BuyStringStorage(std.js* self, uint _Capacity)
 	{
 		*(int*)((nint)self + 12) = 0;
 		*(int*)((nint)self + 16) = 0;
@@ -301,7 +301,7 @@ internal partial class Module1
 		{
 			bnx();
 		}
-		std.at* buffer = bnz((std.jv*)((nint)self + 8), _Capacity);
+		std.at* buffer = Allocate((std.jv*)((nint)self + 8), _Capacity);
 		*(std.at**)((nint)self + 12) = buffer;
 		*(std.at**)((nint)self + 16) = buffer;
 		*(std.at**)((nint)self + 20) = (std.at*)((int)_Capacity * 28 + (nint)buffer);
@@ -312,7 +312,7 @@ internal partial class Module1
 	/// Destroys every element in [first, last) before freeing the buffer, then clears all three
 	/// pointers so the vector reads as empty.
 	/// </summary>
-	internal unsafe static void bnt(std.js* self)
+	internal unsafe static void TidyStringVector(std.js* self)
 	{
 		std.at* first = *(std.at**)((nint)self + 12);
 		if (first != null)
@@ -323,7 +323,7 @@ internal partial class Module1
 			{
 				do
 				{
-					bxq(current);
+					DestroyString(current);
 					current = (std.at*)((nint)current + 28);
 				}
 				while (current != last);
@@ -335,26 +335,26 @@ internal partial class Module1
 		*(int*)((nint)self + 20) = 0;
 	}
 
-	internal unsafe static void bnv(std.js* self, std.at* _First, std.at* _Last)
+	internal unsafe static void DestroyStrings(std.js* self, std.at* _First, std.at* _Last)
 	{
 		std.at* current = _First;
 		if (_First != _Last)
 		{
 			do
 			{
-				bxq(current);
+				DestroyString(current);
 				current = (std.at*)((nint)current + 28);
 			}
 			while (current != _Last);
 		}
 	}
 
-	internal unsafe static void bny(std.jv* self, std.at* _Ptr, uint _Count)
+	internal unsafe static void DeallocateStrings(std.jv* self, std.at* _Ptr, uint _Count)
 	{
 		delete((void*)_Ptr);
 	}
 
-	internal unsafe static void bob(std.jx* self, int* _Ptr, uint _Count)
+	internal unsafe static void DeallocateInts(std.jx* self, int* _Ptr, uint _Count)
 	{
 		delete((void*)_Ptr);
 	}
@@ -363,7 +363,7 @@ internal partial class Module1
 	/// Moves [_First, _Last) so that it ends at _Dest. It copies back to front, so the destination
 	/// may overlap the source higher up. Returns the new start.
 	/// </summary>
-	internal unsafe static std.at* bog(std.at* _First, std.at* _Last, std.at* _Dest)
+	internal unsafe static std.at* CopyStringsBackward(std.at* _First, std.at* _Last, std.at* _Dest)
 	{
 		std.at* result = (std.at*)((nint)_Dest - ((nint)_Last - (nint)_First) / 28 * 28);
 		std.at* current = _Last;
@@ -384,7 +384,7 @@ internal partial class Module1
 	/// Copy-constructs *_Val at _Ptr. A null slot is skipped. If the copy throws, the placement
 	/// delete runs for the slot.
 	/// </summary>
-	internal unsafe static void boi(std.jv* self, std.at* _Ptr, std.at* _Val)
+	internal unsafe static void ConstructString(std.jv* self, std.at* _Ptr, std.at* _Val)
 	{
 		void* place = (void*)_Ptr;
 		std.at* target = _Ptr;
@@ -412,7 +412,7 @@ internal partial class Module1
 	/// Writes _Count copies of *_Val starting at _Ptr and returns the position one past the last
 	/// written element. 4 is the pointer size of this 32-bit layout.
 	/// </summary>
-	internal unsafe static DeformableMeshDisplayList** bov(std.db* self, DeformableMeshDisplayList** _Ptr, uint _Count, DeformableMeshDisplayList** _Val)
+	internal unsafe static DeformableMeshDisplayList** FillDisplayListPointers(std.db* self, DeformableMeshDisplayList** _Ptr, uint _Count, DeformableMeshDisplayList** _Val)
 	{
 		DeformableMeshDisplayList** current = _Ptr;
 		uint remaining = _Count;
@@ -429,7 +429,7 @@ internal partial class Module1
 		return (DeformableMeshDisplayList**)((int)(_Count * 4U) + (nint)_Ptr);
 	}
 
-	internal unsafe static DeformableMeshDisplayList** bpc(std.db* self, DeformableMeshDisplayList** _First, DeformableMeshDisplayList** _Last, DeformableMeshDisplayList** _Ptr)
+	internal unsafe static DeformableMeshDisplayList** CopyDisplayListPointersInto(std.db* self, DeformableMeshDisplayList** _First, DeformableMeshDisplayList** _Last, DeformableMeshDisplayList** _Ptr)
 	{
 		uint count = (uint)(int)((nint)_Last - (nint)_First >> 2);
 		int byteCount = (int)count * 4;
@@ -445,7 +445,7 @@ internal partial class Module1
 	/// Copies the range so that it ends at _Dest and returns the new start. memmove_s tolerates
 	/// overlap.
 	/// </summary>
-	internal unsafe static DeformableMeshDisplayList** bpd(DeformableMeshDisplayList** _First, DeformableMeshDisplayList** _Last, DeformableMeshDisplayList** _Dest)
+	internal unsafe static DeformableMeshDisplayList** CopyDisplayListPointersBackward(DeformableMeshDisplayList** _First, DeformableMeshDisplayList** _Last, DeformableMeshDisplayList** _Dest)
 	{
 		int count = (int)((nint)_Last - (nint)_First >> 2);
 		int byteCount = count * 4;
@@ -461,7 +461,7 @@ internal partial class Module1
 	/// Reverses the pointer range in place by swapping from both ends. The loop stops when the ends
 	/// meet or cross.
 	/// </summary>
-	internal unsafe static void bpi(std.cx* self, DeformableTriangle** _First, DeformableTriangle** _Last)
+	internal unsafe static void ReverseDeformableTrianglePointers(std.cx* self, DeformableTriangle** _First, DeformableTriangle** _Last)
 	{
 		if (_First != _Last)
 		{
@@ -484,7 +484,7 @@ internal partial class Module1
 	/// <summary>
 	/// Divides in place by multiplying by the reciprocal. A zero scalar gives infinities or NaN.
 	/// </summary>
-	internal unsafe static Vector3f* bpn(Vector3f* self, float fScalar)
+	internal unsafe static Vector3f* DivideVector3fInPlace(Vector3f* self, float fScalar)
 	{
 		float inverse = (float)(1.0 / fScalar);
 		*(float*)self = (float)((double)(*(float*)self) * (double)inverse);
@@ -498,7 +498,7 @@ internal partial class Module1
 	/// values always unequal.
 	/// </summary>
 	[return: MarshalAs(UnmanagedType.U1)]
-	internal unsafe static bool bpo(DeformableVertexInfo* self, DeformableVertexInfo* r)
+	internal unsafe static bool DeformableVertexInfoNotEqual(DeformableVertexInfo* self, DeformableVertexInfo* r)
 	{
 		bool result;
 		if (*(float*)self == *(float*)r && *(float*)((nint)self + 4) == *(float*)((nint)r + 4) && *(float*)((nint)self + 8) == *(float*)((nint)r + 8) && *(float*)((nint)self + 12) == *(float*)((nint)r + 12) && *(float*)((nint)self + 16) == *(float*)((nint)r + 16) && *(float*)((nint)self + 20) == *(float*)((nint)r + 20))
@@ -515,7 +515,7 @@ internal partial class Module1
 	/// <summary>
 	/// Zeroes the node's vector fields and leading ints, and sets the int at offset 104 to -1.
 	/// </summary>
-	internal unsafe static DigraphNode* bpp(DigraphNode* self)
+	internal unsafe static DigraphNode* InitDigraphNode(DigraphNode* self)
 	{
 		*(float*)((nint)self + 20) = 0f;
 		*(float*)((nint)self + 20 + 4) = 0f;
@@ -544,7 +544,7 @@ internal partial class Module1
 		return self;
 	}
 
-	internal unsafe static DeformableVertexInfo* bpq(DeformableVertexInfo* self)
+	internal unsafe static DeformableVertexInfo* InitDeformableVertexInfo(DeformableVertexInfo* self)
 	{
 		*(float*)self = 0f;
 		*(float*)((nint)self + 4) = 0f;
@@ -556,7 +556,7 @@ internal partial class Module1
 	}
 
 	[SpecialName]
-	internal unsafe static BoundingBox* bps(BoundingBox* self, BoundingBox* other)
+	internal unsafe static BoundingBox* InitBoundingBox(BoundingBox* self, BoundingBox* other)
 	{
 		*(float*)self = *(float*)other;
 		*(float*)((nint)self + 4) = *(float*)((nint)other + 4);
@@ -567,7 +567,7 @@ internal partial class Module1
 		return self;
 	}
 
-	internal unsafe static DeformableVertexInfo* bpt(DeformableVertexInfo* self, DeformableVertexInfo* other)
+	internal unsafe static DeformableVertexInfo* AssignDeformableVertexInfo(DeformableVertexInfo* self, DeformableVertexInfo* other)
 	{
 		*(float*)self = *(float*)other;
 		*(float*)((nint)self + 4) = *(float*)((nint)other + 4);
@@ -579,7 +579,7 @@ internal partial class Module1
 	}
 
 	[SpecialName]
-	internal unsafe static DeformableVertexInfo* bpq(DeformableVertexInfo* self, DeformableVertexInfo* other)
+	internal unsafe static DeformableVertexInfo* InitDeformableVertexInfo(DeformableVertexInfo* self, DeformableVertexInfo* other)
 	{
 		*(float*)self = *(float*)other;
 		*(float*)((nint)self + 4) = *(float*)((nint)other + 4);
@@ -595,7 +595,7 @@ internal partial class Module1
 	/// size, it is copied in place. If it fits within capacity, the overlapping part is copied and
 	/// the rest appended. Otherwise the old buffer is freed and a new one allocated.
 	/// </summary>
-	internal unsafe static std.dd* bpx(std.dd* self, std.dd* _Right)
+	internal unsafe static std.dd* AssignDigraphNodePointerVector(std.dd* self, std.dd* _Right)
 	{
 		if (self != _Right)
 		{
@@ -604,7 +604,7 @@ internal partial class Module1
 			int count = (int)((nint)rightLast - (nint)rightFirst) >> 2;
 			if (count == 0)
 			{
-				bqa(self);
+				ClearVector(self);
 			}
 			else
 			{
@@ -613,7 +613,7 @@ internal partial class Module1
 				// Sizes are compared as unsigned counts.
 				if ((uint)count <= (uint)size)
 				{
-					bto(rightFirst, rightLast, first);
+					CopyDigraphNodePointers(rightFirst, rightLast, first);
 					*(DigraphNode***)((nint)self + 16) = (DigraphNode**)((nint)(count * 4) + (nint)(*(DigraphNode***)((nint)self + 12)));
 				}
 				else
@@ -630,8 +630,8 @@ internal partial class Module1
 					if ((uint)count <= (uint)capacity)
 					{
 						DigraphNode** middle = (DigraphNode**)((nint)(size * 4) + (nint)rightFirst);
-						bto(rightFirst, middle, first);
-						*(DigraphNode***)((nint)self + 16) = btp(self, middle, rightLast, *(DigraphNode***)((nint)self + 16));
+						CopyDigraphNodePointers(rightFirst, middle, first);
+						*(DigraphNode***)((nint)self + 16) = CopyDigraphNodePointersInto(self, middle, rightLast, *(DigraphNode***)((nint)self + 16));
 					}
 					else
 					{
@@ -642,9 +642,9 @@ internal partial class Module1
 							delete((void*)first);
 						}
 						uint newCount = (uint)count;
-						if (ayc(self, newCount))
+						if (BuyDigraphNodePointerStorage(self, newCount))
 						{
-							*(DigraphNode***)((nint)self + 16) = btp(self, rightFirst, rightLast, *(DigraphNode***)((nint)self + 12));
+							*(DigraphNode***)((nint)self + 16) = CopyDigraphNodePointersInto(self, rightFirst, rightLast, *(DigraphNode***)((nint)self + 12));
 						}
 					}
 				}
@@ -656,7 +656,7 @@ internal partial class Module1
 	/// <summary>
 	/// Checked indexing: a _Pos at or past the size raises the invalid-parameter handler.
 	/// </summary>
-	internal unsafe static DigraphNode** bpy(std.dd* self, uint _Pos)
+	internal unsafe static DigraphNode** DigraphNodePointerVectorAt(std.dd* self, uint _Pos)
 	{
 		DigraphNode** first = *(DigraphNode***)((nint)self + 12);
 		if (_Pos >= (uint)((int)((nint)(*(DigraphNode***)((nint)self + 16)) - (nint)first) >> 2))
@@ -669,7 +669,7 @@ internal partial class Module1
 	/// <summary>
 	/// Same assignment strategy as for the node vector, applied to edges.
 	/// </summary>
-	internal unsafe static std.df* bqb(std.df* self, std.df* _Right)
+	internal unsafe static std.df* AssignDigraphEdgePointerVector(std.df* self, std.df* _Right)
 	{
 		if (self != _Right)
 		{
@@ -678,7 +678,7 @@ internal partial class Module1
 			int count = (int)((nint)rightLast - (nint)rightFirst) >> 2;
 			if (count == 0)
 			{
-				bqd(self);
+				ClearVector(self);
 			}
 			else
 			{
@@ -686,7 +686,7 @@ internal partial class Module1
 				int size = (int)((nint)(*(DigraphEdge***)((nint)self + 16)) - (nint)first) >> 2;
 				if ((uint)count <= (uint)size)
 				{
-					btr(rightFirst, rightLast, first);
+					CopyDigraphEdgePointers(rightFirst, rightLast, first);
 					*(DigraphEdge***)((nint)self + 16) = (DigraphEdge**)((nint)(count * 4) + (nint)(*(DigraphEdge***)((nint)self + 12)));
 				}
 				else
@@ -703,8 +703,8 @@ internal partial class Module1
 					if ((uint)count <= (uint)capacity)
 					{
 						DigraphEdge** middle = (DigraphEdge**)((nint)(size * 4) + (nint)rightFirst);
-						btr(rightFirst, middle, first);
-						*(DigraphEdge***)((nint)self + 16) = bts(self, middle, rightLast, *(DigraphEdge***)((nint)self + 16));
+						CopyDigraphEdgePointers(rightFirst, middle, first);
+						*(DigraphEdge***)((nint)self + 16) = CopyDigraphEdgePointersInto(self, middle, rightLast, *(DigraphEdge***)((nint)self + 16));
 					}
 					else
 					{
@@ -713,9 +713,9 @@ internal partial class Module1
 							delete((void*)first);
 						}
 						uint newCount = (uint)count;
-						if (aye(self, newCount))
+						if (BuyDigraphEdgePointerStorage(self, newCount))
 						{
-							*(DigraphEdge***)((nint)self + 16) = bts(self, rightFirst, rightLast, *(DigraphEdge***)((nint)self + 12));
+							*(DigraphEdge***)((nint)self + 16) = CopyDigraphEdgePointersInto(self, rightFirst, rightLast, *(DigraphEdge***)((nint)self + 12));
 						}
 					}
 				}
@@ -724,7 +724,7 @@ internal partial class Module1
 		return self;
 	}
 
-	internal unsafe static std.kj* bqg(std.ki* self, std.kj* result)
+	internal unsafe static std.kj* SubDigraphVectorBegin(std.ki* self, std.kj* result)
 	{
 		SubDigraph* first = *(SubDigraph**)((nint)self + 12);
 		*(int*)result = 0;
@@ -737,7 +737,7 @@ internal partial class Module1
 		return result;
 	}
 
-	internal unsafe static std.kj* bqh(std.ki* self, std.kj* result)
+	internal unsafe static std.kj* SubDigraphVectorEnd(std.ki* self, std.kj* result)
 	{
 		SubDigraph* last = *(SubDigraph**)((nint)self + 16);
 		*(int*)result = 0;
@@ -750,7 +750,7 @@ internal partial class Module1
 		return result;
 	}
 
-	internal unsafe static std.kb.iterator* bqm(std.kb* self, std.kb.iterator* result)
+	internal unsafe static std.kb.iterator* FloatMapEnd(std.kb* self, std.kb.iterator* result)
 	{
 		*(int*)((nint)result + 4) = *(int*)((nint)self + 24);
 		*(int*)result = *(int*)self;
@@ -762,7 +762,7 @@ internal partial class Module1
 	/// container, raises the invalid-parameter handler.
 	/// </summary>
 	[return: MarshalAs(UnmanagedType.U1)]
-	internal unsafe static bool bqo(std.kb.const_iterator* self, std.kb.const_iterator* _Right)
+	internal unsafe static bool IteratorNotEqual(std.kb.const_iterator* self, std.kb.const_iterator* _Right)
 	{
 		uint container = (uint)(*(int*)self);
 		int hasContainer;
@@ -782,7 +782,7 @@ internal partial class Module1
 	}
 
 	[return: MarshalAs(UnmanagedType.U1)]
-	internal unsafe static bool bqr(std.ka* self, std.ka* _Right)
+	internal unsafe static bool IteratorNotEqual(std.ka* self, std.ka* _Right)
 	{
 		uint container = (uint)(*(int*)self);
 		int hasContainer;
@@ -801,7 +801,7 @@ internal partial class Module1
 		return *(int*)((nint)self + 4) != *(int*)((nint)_Right + 4);
 	}
 
-	internal unsafe static int* bqx(std.ju* self, uint _Pos)
+	internal unsafe static int* IntVectorAt(std.ju* self, uint _Pos)
 	{
 		int* first = *(int**)((nint)self + 12);
 		if (_Pos >= (uint)((int)((nint)(*(int**)((nint)self + 16)) - (nint)first) >> 2))
@@ -811,22 +811,22 @@ internal partial class Module1
 		return (int*)((int)(_Pos * 4U) + (nint)(*(int**)((nint)self + 12)));
 	}
 
-	internal unsafe static void bqy(std.km* self)
+	internal unsafe static void DeleteOwnedBlock(std.km* self)
 	{
 		delete(*(void**)self);
 	}
 
-	internal unsafe static void bqz(std.kn* self)
+	internal unsafe static void DeleteOwnedBlock(std.kn* self)
 	{
 		delete(*(void**)self);
 	}
 
-	internal unsafe static void bra(std.ko* self)
+	internal unsafe static void DeleteOwnedBlock(std.ko* self)
 	{
 		delete(*(void**)self);
 	}
 
-	internal unsafe static std.dh* ava(std.dd* self, std.dh* result)
+	internal unsafe static std.dh* DigraphNodePointerVectorBegin(std.dd* self, std.dh* result)
 	{
 		DigraphNode** first = *(DigraphNode***)((nint)self + 12);
 		*(int*)result = 0;
@@ -839,7 +839,7 @@ internal partial class Module1
 		return result;
 	}
 
-	internal unsafe static std.dh* avb(std.dd* self, std.dh* result)
+	internal unsafe static std.dh* DigraphNodePointerVectorEnd(std.dd* self, std.dh* result)
 	{
 		DigraphNode** last = *(DigraphNode***)((nint)self + 16);
 		*(int*)result = 0;
@@ -852,7 +852,7 @@ internal partial class Module1
 		return result;
 	}
 
-	internal unsafe static DigraphNode** brd(std.dd* self, DigraphNode** _Ptr, uint _Count, DigraphNode** _Val)
+	internal unsafe static DigraphNode** FillDigraphNodePointers(std.dd* self, DigraphNode** _Ptr, uint _Count, DigraphNode** _Val)
 	{
 		DigraphNode** current = _Ptr;
 		uint remaining = _Count;
@@ -869,7 +869,7 @@ internal partial class Module1
 		return (DigraphNode**)((int)(_Count * 4U) + (nint)_Ptr);
 	}
 
-	internal unsafe static std.di* bre(std.df* self, std.di* result)
+	internal unsafe static std.di* DigraphEdgePointerVectorBegin(std.df* self, std.di* result)
 	{
 		DigraphEdge** first = *(DigraphEdge***)((nint)self + 12);
 		*(int*)result = 0;
@@ -882,7 +882,7 @@ internal partial class Module1
 		return result;
 	}
 
-	internal unsafe static std.di* brf(std.df* self, std.di* result)
+	internal unsafe static std.di* DigraphEdgePointerVectorEnd(std.df* self, std.di* result)
 	{
 		DigraphEdge** last = *(DigraphEdge***)((nint)self + 16);
 		*(int*)result = 0;
@@ -895,7 +895,7 @@ internal partial class Module1
 		return result;
 	}
 
-	internal unsafe static DigraphEdge** bri(std.df* self, DigraphEdge** _Ptr, uint _Count, DigraphEdge** _Val)
+	internal unsafe static DigraphEdge** FillDigraphEdgePointers(std.df* self, DigraphEdge** _Ptr, uint _Count, DigraphEdge** _Val)
 	{
 		DigraphEdge** current = _Ptr;
 		uint remaining = _Count;
@@ -915,7 +915,7 @@ internal partial class Module1
 	/// <summary>
 	/// Destroys each 48-byte element in turn, then frees the buffer and clears the pointers.
 	/// </summary>
-	internal unsafe static void brl(std.ki* self)
+	internal unsafe static void TidySubDigraphVector(std.ki* self)
 	{
 		SubDigraph* first = *(SubDigraph**)((nint)self + 12);
 		if (first != null)
@@ -926,7 +926,7 @@ internal partial class Module1
 			{
 				do
 				{
-					bpw(current);
+					DestroySubDigraph(current);
 					current = (SubDigraph*)((nint)current + 48);
 				}
 				while (current != last);
@@ -938,7 +938,7 @@ internal partial class Module1
 		*(int*)((nint)self + 20) = 0;
 	}
 
-	internal unsafe static float* brn(std.kp._Node* _Pnode)
+	internal unsafe static float* FloatMapNodeValue(std.kp._Node* _Pnode)
 	{
 		return (float*)((nint)_Pnode + 12);
 	}
@@ -947,7 +947,7 @@ internal partial class Module1
 	/// Strict less-than ordering for the tree keys. NaN compares as neither less nor greater.
 	/// </summary>
 	[return: MarshalAs(UnmanagedType.U1)]
-	internal unsafe static bool brq(std.kg* self, float* _Left, float* _Right)
+	internal unsafe static bool FloatLess(std.kg* self, float* _Left, float* _Right)
 	{
 		int result;
 		if (*_Left < *_Right)
@@ -965,7 +965,7 @@ internal partial class Module1
 	/// Equality test for iterators, with the same container check as the inequality test.
 	/// </summary>
 	[return: MarshalAs(UnmanagedType.U1)]
-	internal unsafe static bool brr(std.kb.const_iterator* self, std.kb.const_iterator* _Right)
+	internal unsafe static bool IteratorEqual(std.kb.const_iterator* self, std.kb.const_iterator* _Right)
 	{
 		uint container = (uint)(*(int*)self);
 		int hasContainer;
@@ -984,7 +984,7 @@ internal partial class Module1
 		return *(int*)((nint)self + 4) == *(int*)((nint)_Right + 4);
 	}
 
-	internal unsafe static std.kp._Node* brs(std.kb.const_iterator* self)
+	internal unsafe static std.kp._Node* FloatMapIteratorNode(std.kb.const_iterator* self)
 	{
 		return *(std.kp._Node**)((nint)self + 4);
 	}
@@ -993,7 +993,7 @@ internal partial class Module1
 	/// Allocates a 4-byte proxy that points back to the container and stores it at offset 0. A null
 	/// allocation stores a null proxy.
 	/// </summary>
-	internal unsafe static std.ko* bsa(std.ko* self, std.ee* _Al)
+	internal unsafe static std.ko* InitAuxiliaryProxy(std.ko* self, std.ee* _Al)
 	{
 		void* memory = @new(4U);
 		std._Aux_cont* proxy;
@@ -1024,60 +1024,60 @@ internal partial class Module1
 		return self;
 	}
 
-	internal unsafe static void bsd(std.ki* self, SubDigraph* _First, SubDigraph* _Last)
+	internal unsafe static void DestroySubDigraphs(std.ki* self, SubDigraph* _First, SubDigraph* _Last)
 	{
 		SubDigraph* current = _First;
 		if (_First != _Last)
 		{
 			do
 			{
-				bpw(current);
+				DestroySubDigraph(current);
 				current = (SubDigraph*)((nint)current + 48);
 			}
 			while (current != _Last);
 		}
 	}
 
-	internal unsafe static void bsg(std.kl* self, SubDigraph* _Ptr, uint _Count)
+	internal unsafe static void DeallocateSubDigraphs(std.kl* self, SubDigraph* _Ptr, uint _Count)
 	{
 		delete((void*)_Ptr);
 	}
 
 	/// <summary>
 	/// The byte at offset 21 is the sentinel flag: nonzero marks the tree's head node. The byte at
-	/// offset 20 is returned by bsw.
+	/// offset 20 is returned by FloatMapNodeColor.
 	/// </summary>
-	internal unsafe static sbyte* bsi(std.kp._Node* _Pnode)
+	internal unsafe static sbyte* FloatMapNodeIsNil(std.kp._Node* _Pnode)
 	{
 		return (sbyte*)((nint)_Pnode + 21);
 	}
 
-	internal unsafe static std.kp._Node** bsj(std.kp._Node* _Pnode)
+	internal unsafe static std.kp._Node** FloatMapNodeLeft(std.kp._Node* _Pnode)
 	{
 		return (std.kp._Node**)_Pnode;
 	}
 
-	internal unsafe static std.kp._Node** bsk(std.kp._Node* _Pnode)
+	internal unsafe static std.kp._Node** FloatMapNodeParent(std.kp._Node* _Pnode)
 	{
 		return (std.kp._Node**)((nint)_Pnode + 4);
 	}
 
-	internal unsafe static std.kp._Node** bsl(std.kp._Node* _Pnode)
+	internal unsafe static std.kp._Node** FloatMapNodeRight(std.kp._Node* _Pnode)
 	{
 		return (std.kp._Node**)((nint)_Pnode + 8);
 	}
 
-	internal unsafe static std.kp._Node** bsp(std.kb* self)
+	internal unsafe static std.kp._Node** FloatMapRightmostSlot(std.kb* self)
 	{
 		return (std.kp._Node**)((nint)(*(std.kp._Node**)((nint)self + 24)) + 8);
 	}
 
-	internal unsafe static float* bsq(std.kk* _Val)
+	internal unsafe static float* FloatKey(std.kk* _Val)
 	{
 		return (float*)_Val;
 	}
 
-	internal unsafe static void bsr(std.ks* self, std.kp._Node* _Ptr, uint _Count)
+	internal unsafe static void DeallocateFloatMapNode(std.ks* self, std.kp._Node* _Ptr, uint _Count)
 	{
 		delete((void*)_Ptr);
 	}
@@ -1099,12 +1099,12 @@ internal partial class Module1
 		delete((void*)_Ptr);
 	}
 
-	internal unsafe static sbyte* bsw(std.kp._Node* _Pnode)
+	internal unsafe static sbyte* FloatMapNodeColor(std.kp._Node* _Pnode)
 	{
 		return (sbyte*)((nint)_Pnode + 20);
 	}
 
-	internal unsafe static std.kp._Node** bsz(std.kb* self)
+	internal unsafe static std.kp._Node** FloatMapRootSlot(std.kb* self)
 	{
 		return (std.kp._Node**)((nint)(*(std.kp._Node**)((nint)self + 24)) + 4);
 	}
@@ -1113,14 +1113,14 @@ internal partial class Module1
 	/// Erases a subtree without rebalancing. It recurses into the right child at offset 8, then
 	/// loops down the left child at offset 0, freeing each node, until it reaches the sentinel.
 	/// </summary>
-	internal unsafe static void btg(std.kb* self, std.kp._Node* _Rootnode)
+	internal unsafe static void EraseFloatMapSubtree(std.kb* self, std.kp._Node* _Rootnode)
 	{
 		std.kp._Node* node = _Rootnode;
 		if (*(sbyte*)((nint)_Rootnode + 21) == 0)
 		{
 			do
 			{
-				btg(self, *(std.kp._Node**)((nint)node + 8));
+				EraseFloatMapSubtree(self, *(std.kp._Node**)((nint)node + 8));
 				node = *(std.kp._Node**)node;
 				delete((void*)_Rootnode);
 				_Rootnode = node;
@@ -1129,7 +1129,7 @@ internal partial class Module1
 		}
 	}
 
-	internal unsafe static void btm(std.dd* self, std.dh _Where, std.de _First, std.de _Last)
+	internal unsafe static void InsertDigraphNodePointers(std.dd* self, std.dh _Where, std.de _First, std.de _Last)
 	{
 		std.forward_iterator_tag tag = default(std.forward_iterator_tag);
 		bub(self, _Where, _First, _Last, tag);
@@ -1138,7 +1138,7 @@ internal partial class Module1
 	/// <summary>
 	/// Copies the range to _Dest, overlap-safe, and returns the position one past the copied end.
 	/// </summary>
-	internal unsafe static DigraphNode** bto(DigraphNode** _First, DigraphNode** _Last, DigraphNode** _Dest)
+	internal unsafe static DigraphNode** CopyDigraphNodePointers(DigraphNode** _First, DigraphNode** _Last, DigraphNode** _Dest)
 	{
 		int count = (int)((nint)_Last - (nint)_First >> 2);
 		int byteCount = count * 4;
@@ -1150,7 +1150,7 @@ internal partial class Module1
 		return (DigraphNode**)result;
 	}
 
-	internal unsafe static DigraphNode** btp(std.dd* self, DigraphNode** _First, DigraphNode** _Last, DigraphNode** _Ptr)
+	internal unsafe static DigraphNode** CopyDigraphNodePointersInto(std.dd* self, DigraphNode** _First, DigraphNode** _Last, DigraphNode** _Ptr)
 	{
 		uint count = (uint)(int)((nint)_Last - (nint)_First >> 2);
 		int byteCount = (int)count * 4;

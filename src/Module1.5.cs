@@ -14,7 +14,7 @@ internal partial class Module1
 	/// Copies [_First, _Last) forward to _Dest and returns the end of the written range. memmove_s
 	/// is used, so overlapping ranges are allowed.
 	/// </summary>
-	internal unsafe static DigraphEdge** btr(DigraphEdge** _First, DigraphEdge** _Last, DigraphEdge** _Dest)
+	internal unsafe static DigraphEdge** CopyDigraphEdgePointers(DigraphEdge** _First, DigraphEdge** _Last, DigraphEdge** _Dest)
 	{
 		// Element count is the byte distance divided by 4, so these routines assume 4-byte
 		// pointers; for example a 12-byte range gives 3 elements.
@@ -30,9 +30,9 @@ internal partial class Module1
 		return (DigraphEdge**)(void*)(byte*)end;
 	}
 	/// <summary>
-	/// Same forward copy as btr, used by a container; the container argument is never read.
+	/// Same forward copy as CopyDigraphEdgePointers, used by a container; the container argument is never read.
 	/// </summary>
-	internal unsafe static DigraphEdge** bts(std.df* container, DigraphEdge** _First, DigraphEdge** _Last, DigraphEdge** _Ptr)
+	internal unsafe static DigraphEdge** CopyDigraphEdgePointersInto(std.df* container, DigraphEdge** _First, DigraphEdge** _Last, DigraphEdge** _Ptr)
 	{
 		uint count = (uint)(int)((byte*)_Last - (byte*)_First >> 2);
 		int byteCount = (int)count * 4;
@@ -43,7 +43,7 @@ internal partial class Module1
 		}
 		return (DigraphEdge**)(void*)(byte*)end;
 	}
-	internal unsafe static DigraphNode** btu(std.dd* container, DigraphNode** _First, DigraphNode** _Last, DigraphNode** _Ptr)
+	internal unsafe static DigraphNode** MoveDigraphNodePointersInto(std.dd* container, DigraphNode** _First, DigraphNode** _Last, DigraphNode** _Ptr)
 	{
 		uint count = (uint)(int)((byte*)_Last - (byte*)_First >> 2);
 		int byteCount = (int)count * 4;
@@ -58,7 +58,7 @@ internal partial class Module1
 	/// Copies [_First, _Last) so that it ends at _Dest and returns the new start. For example, 3
 	/// elements with _Dest at 0x100 start at 0xF4.
 	/// </summary>
-	internal unsafe static DigraphNode** btv(DigraphNode** _First, DigraphNode** _Last, DigraphNode** _Dest)
+	internal unsafe static DigraphNode** CopyDigraphNodePointersBackward(DigraphNode** _First, DigraphNode** _Last, DigraphNode** _Dest)
 	{
 		int count = (int)((byte*)_Last - (byte*)_First >> 2);
 		int byteCount = count * 4;
@@ -69,7 +69,7 @@ internal partial class Module1
 		}
 		return start;
 	}
-	internal unsafe static DigraphEdge** btw(std.df* container, DigraphEdge** _First, DigraphEdge** _Last, DigraphEdge** _Ptr)
+	internal unsafe static DigraphEdge** MoveDigraphEdgePointersInto(std.df* container, DigraphEdge** _First, DigraphEdge** _Last, DigraphEdge** _Ptr)
 	{
 		uint count = (uint)(int)((byte*)_Last - (byte*)_First >> 2);
 		int byteCount = (int)count * 4;
@@ -80,7 +80,7 @@ internal partial class Module1
 		}
 		return (DigraphEdge**)(void*)(byte*)end;
 	}
-	internal unsafe static DigraphEdge** btx(DigraphEdge** _First, DigraphEdge** _Last, DigraphEdge** _Dest)
+	internal unsafe static DigraphEdge** CopyDigraphEdgePointersBackward(DigraphEdge** _First, DigraphEdge** _Last, DigraphEdge** _Dest)
 	{
 		int count = (int)((byte*)_Last - (byte*)_First >> 2);
 		int byteCount = count * 4;
@@ -95,7 +95,7 @@ internal partial class Module1
 	/// Assigns _Val to every 48-byte SubDigraph in [_First, _Last): the node array at offset 0 and
 	/// the edge array at offset 24 are assigned separately.
 	/// </summary>
-	internal unsafe static void btz(SubDigraph* _First, SubDigraph* _Last, SubDigraph* _Val)
+	internal unsafe static void FillSubDigraphs(SubDigraph* _First, SubDigraph* _Last, SubDigraph* _Val)
 	{
 		SubDigraph* current = _First;
 		if (_First != _Last)
@@ -105,8 +105,8 @@ internal partial class Module1
 			SubDigraph* valueEdges = (SubDigraph*)((byte*)_Val + 24);
 			do
 			{
-				Module1.bpx((std.dd*)current, (std.dd*)_Val);
-				Module1.bqb((std.df*)((byte*)current + 24), (std.df*)valueEdges);
+				Module1.AssignDigraphNodePointerVector((std.dd*)current, (std.dd*)_Val);
+				Module1.AssignDigraphEdgePointerVector((std.df*)((byte*)current + 24), (std.df*)valueEdges);
 				current = (SubDigraph*)((byte*)current + 48);
 			}
 			while (current != _Last);
@@ -116,7 +116,7 @@ internal partial class Module1
 	/// Assigns elements front to back into _Dest. This is only correct when _Dest does not overlap
 	/// the source above _First. The returned end is rounded down to whole 48-byte elements.
 	/// </summary>
-	internal unsafe static SubDigraph* buc(SubDigraph* _First, SubDigraph* _Last, SubDigraph* _Dest, std.random_access_iterator_tag iteratorCategory, std._Nonscalar_ptr_iterator_tag pointerCategory, std._Range_checked_iterator_tag rangeChecked)
+	internal unsafe static SubDigraph* CopySubDigraphs(SubDigraph* _First, SubDigraph* _Last, SubDigraph* _Dest, std.random_access_iterator_tag iteratorCategory, std._Nonscalar_ptr_iterator_tag pointerCategory, std._Range_checked_iterator_tag rangeChecked)
 	{
 		SubDigraph* result = (SubDigraph*)((byte*)_Dest + ((byte*)_Last - (byte*)_First) / 48 * 48);
 		SubDigraph* current = _First;
@@ -127,9 +127,9 @@ internal partial class Module1
 			nint offset = (nint)((byte*)_Dest - (byte*)_First);
 			do
 			{
-				Module1.bpx((std.dd*)((byte*)current + offset), (std.dd*)current);
+				Module1.AssignDigraphNodePointerVector((std.dd*)((byte*)current + offset), (std.dd*)current);
 				SubDigraph* edges = (SubDigraph*)((byte*)current + 24);
-				Module1.bqb((std.df*)((byte*)edges + offset), (std.df*)edges);
+				Module1.AssignDigraphEdgePointerVector((std.df*)((byte*)edges + offset), (std.df*)edges);
 				current = (SubDigraph*)((byte*)current + 48);
 			}
 			while (current != _Last);
@@ -140,7 +140,7 @@ internal partial class Module1
 	/// Reverses the pointer range in place. It stops when the two ends meet or cross, so empty,
 	/// single-element and odd-length ranges all end correctly.
 	/// </summary>
-	internal unsafe static void bue(std.dd* container, DigraphNode** _First, DigraphNode** _Last)
+	internal unsafe static void ReverseDigraphNodePointers(std.dd* container, DigraphNode** _First, DigraphNode** _Last)
 	{
 		if (_First != _Last)
 		{
@@ -164,7 +164,7 @@ internal partial class Module1
 	/// Assigns back to front so that it ends at _Dest, which is safe when the destination overlaps
 	/// the source at a higher address. Returns the start of the written range.
 	/// </summary>
-	internal unsafe static SubDigraph* buh(SubDigraph* _First, SubDigraph* _Last, SubDigraph* _Dest, std.random_access_iterator_tag iteratorCategory, std._Nonscalar_ptr_iterator_tag pointerCategory, std._Range_checked_iterator_tag rangeChecked)
+	internal unsafe static SubDigraph* CopySubDigraphsBackward(SubDigraph* _First, SubDigraph* _Last, SubDigraph* _Dest, std.random_access_iterator_tag iteratorCategory, std._Nonscalar_ptr_iterator_tag pointerCategory, std._Range_checked_iterator_tag rangeChecked)
 	{
 		SubDigraph* result = (SubDigraph*)((byte*)_Dest - ((byte*)_Last - (byte*)_First) / 48 * 48);
 		SubDigraph* current = _Last;
@@ -174,9 +174,9 @@ internal partial class Module1
 			do
 			{
 				current = (SubDigraph*)((byte*)current - 48);
-				Module1.bpx((std.dd*)((byte*)current + offset), (std.dd*)current);
+				Module1.AssignDigraphNodePointerVector((std.dd*)((byte*)current + offset), (std.dd*)current);
 				SubDigraph* edges = (SubDigraph*)((byte*)current + 24);
-				Module1.bqb((std.df*)((byte*)edges + offset), (std.df*)edges);
+				Module1.AssignDigraphEdgePointerVector((std.df*)((byte*)edges + offset), (std.df*)edges);
 			}
 			while (current != _First);
 		}
@@ -187,7 +187,7 @@ internal partial class Module1
 	/// then Z. Any neighbor that does not match X±1, Y±1 or Z+1 falls through to the slot at offset
 	/// 60, including one that is not adjacent at all.
 	/// </summary>
-	internal unsafe static DeformableCellFace* buk(DeformableCell* cell, DeformableCell* neighbor)
+	internal unsafe static DeformableCellFace* CellFaceToward(DeformableCell* cell, DeformableCell* neighbor)
 	{
 		int neighborX = *(int*)((byte*)neighbor + 4);
 		int cellX = *(int*)((byte*)cell + 4);
@@ -220,7 +220,7 @@ internal partial class Module1
 	/// cleared, and leaves the first 12 bytes unchanged. It returns triangle so the call can be
 	/// chained.
 	/// </summary>
-	internal unsafe static DeformableTriangle* bun(DeformableTriangle* triangle)
+	internal unsafe static DeformableTriangle* InitDeformableTriangle(DeformableTriangle* triangle)
 	{
 		*(float*)((byte*)triangle + 12) = 0f;
 		*(float*)((byte*)triangle + 12 + 4) = 0f;
@@ -255,7 +255,7 @@ internal partial class Module1
 	/// Writes _Count copies of *_Val from _Ptr on and returns _Ptr + _Count. A count of zero writes
 	/// nothing.
 	/// </summary>
-	internal unsafe static DeformableVertex** buu(std.cz* container, DeformableVertex** _Ptr, uint _Count, DeformableVertex** _Val)
+	internal unsafe static DeformableVertex** FillDeformableVertexPointers(std.cz* container, DeformableVertex** _Ptr, uint _Count, DeformableVertex** _Val)
 	{
 		uint remaining = _Count;
 		DeformableVertex** position = _Ptr;
@@ -271,11 +271,11 @@ internal partial class Module1
 		}
 		return (DeformableVertex**)((int)(_Count * 4u) + (nint)_Ptr);
 	}
-	internal unsafe static Vector3f* buv(std.et._Node* _Pnode)
+	internal unsafe static Vector3f* Vector3fMapNodeKey(std.et._Node* _Pnode)
 	{
 		return (Vector3f*)((byte*)_Pnode + 12);
 	}
-	internal unsafe static Vector3f* bva(std.ds* _Val)
+	internal unsafe static Vector3f* Vector3fKey(std.ds* _Val)
 	{
 		return (Vector3f*)_Val;
 	}
@@ -288,7 +288,7 @@ internal partial class Module1
 	/// Builds a tree node: the left, parent and right links come first, the 16-byte value sits at
 	/// offset 12, the colour is at 28, and the flag at 29 is cleared.
 	/// </summary>
-	internal unsafe static std.et._Node* bve(std.et._Node* node, std.et._Node* _Larg, std.et._Node* _Parg, std.et._Node* _Rarg, std.ds* _Val, sbyte _Carg)
+	internal unsafe static std.et._Node* InitVector3fMapNode(std.et._Node* node, std.et._Node* _Larg, std.et._Node* _Parg, std.et._Node* _Rarg, std.ds* _Val, sbyte _Carg)
 	{
 		*(std.et._Node**)node = _Larg;
 		*(std.et._Node**)((byte*)node + 4) = _Parg;
@@ -301,7 +301,7 @@ internal partial class Module1
 		*(sbyte*)((byte*)node + 29) = 0;
 		return node;
 	}
-	internal unsafe static DeformableVertex** bvg(std.cz* container, DeformableVertex** _First, DeformableVertex** _Last, DeformableVertex** _Ptr)
+	internal unsafe static DeformableVertex** CopyDeformableVertexPointersInto(std.cz* container, DeformableVertex** _First, DeformableVertex** _Last, DeformableVertex** _Ptr)
 	{
 		uint count = (uint)(int)((byte*)_Last - (byte*)_First >> 2);
 		int byteCount = (int)count * 4;
@@ -312,7 +312,7 @@ internal partial class Module1
 		}
 		return (DeformableVertex**)(void*)(byte*)end;
 	}
-	internal unsafe static DeformableVertex** bvh(DeformableVertex** _First, DeformableVertex** _Last, DeformableVertex** _Dest)
+	internal unsafe static DeformableVertex** CopyDeformableVertexPointersBackward(DeformableVertex** _First, DeformableVertex** _Last, DeformableVertex** _Dest)
 	{
 		int count = (int)((byte*)_Last - (byte*)_First >> 2);
 		int byteCount = count * 4;
@@ -327,12 +327,12 @@ internal partial class Module1
 	/// Records the submesh drawing into a new display list and stores its id at offset 124. 4864 is
 	/// GL_COMPILE, so the list is compiled and not run.
 	/// </summary>
-	internal unsafe static void bvk(ObjSubmesh* submesh)
+	internal unsafe static void CompileSubmeshDisplayList(ObjSubmesh* submesh)
 	{
 		uint displayList = Module1.glGenLists(1);
 		*(int*)((byte*)submesh + 124) = (int)displayList;
 		Module1.glNewList(displayList, 4864u);
-		Module1.bvj(submesh);
+		Module1.DrawSubmesh(submesh);
 		Module1.glEndList();
 	}
 	/// <summary>
@@ -341,7 +341,7 @@ internal partial class Module1
 	/// because the test uses &gt;= 0.
 	/// </summary>
 	[return: MarshalAs(UnmanagedType.U1)]
-	internal static bool bvm(float Ax, float Ay, float Bx, float By, float Cx, float Cy, float Px, float Py)
+	internal static bool PointInTriangle(float Ax, float Ay, float Bx, float By, float Cx, float Cy, float Px, float Py)
 	{
 		return (float)((double)(float)(Cx - Bx) * (float)(Py - By) - (double)(float)(Px - Bx) * (float)(Cy - By)) >= 0f && (float)((double)(float)(Ax - Cx) * (float)(Py - Cy) - (double)(float)(Ay - Cy) * (float)(Px - Cx)) >= 0f && (float)((double)(float)(Bx - Ax) * (float)(Py - Ay) - (double)(float)(By - Ay) * (float)(Px - Ax)) >= 0f;
 	}
@@ -357,7 +357,7 @@ internal partial class Module1
 		}
 		return (Vector2f*)((int)(_Pos * 8u) + *(int*)((byte*)vector + 12));
 	}
-	internal unsafe static int* bvr(std.ju* container, int* _Ptr, uint _Count, int* _Val)
+	internal unsafe static int* FillInts(std.ju* container, int* _Ptr, uint _Count, int* _Val)
 	{
 		uint remaining = _Count;
 		int* position = _Ptr;
@@ -373,7 +373,7 @@ internal partial class Module1
 		}
 		return (int*)((int)(_Count * 4u) + (nint)_Ptr);
 	}
-	internal unsafe static int* bvu(std.ju* container, int* _First, int* _Last, int* _Ptr)
+	internal unsafe static int* CopyIntsInto(std.ju* container, int* _First, int* _Last, int* _Ptr)
 	{
 		uint count = (uint)(int)((byte*)_Last - (byte*)_First >> 2);
 		int byteCount = (int)count * 4;
@@ -385,9 +385,9 @@ internal partial class Module1
 		return (int*)(void*)(byte*)end;
 	}
 	/// <summary>
-	/// Same as btv for int. Pointer subtraction already counts elements here.
+	/// Same as CopyDigraphNodePointersBackward for int. Pointer subtraction already counts elements here.
 	/// </summary>
-	internal unsafe static int* bvv(int* _First, int* _Last, int* _Dest)
+	internal unsafe static int* CopyIntsBackward(int* _First, int* _Last, int* _Dest)
 	{
 		int count = (int)(_Last - _First);
 		int byteCount = count * 4;
@@ -399,7 +399,7 @@ internal partial class Module1
 		return start;
 	}
 	[return: MarshalAs(UnmanagedType.U1)]
-	internal static bool bvw()
+	internal static bool NotInProcessAttachOrDetach()
 	{
 		int hasDllMainReason;
 		if (Module1.__native_dllmain_reason == uint.MaxValue)
@@ -438,13 +438,13 @@ internal partial class Module1
 		}
 		return (byte)result != 0;
 	}
-	internal unsafe static int bvx(void* cookie)
+	internal unsafe static int DoNothing(void* cookie)
 	{
 		GC.KeepAlive(int.MaxValue);
 		return 0;
 	}
 	[return: MarshalAs(UnmanagedType.U1)]
-	internal static bool bwa()
+	internal static bool InitializationNeeded()
 	{
 		int result;
 		if ((Module1.bvy() && !Module1.arc) || (Module1.bvz() && !Module1.are && Module1.__native_startup_state == __enative_startup_state.__uninitialized))
@@ -485,18 +485,18 @@ internal partial class Module1
 	{
 		Module1.aqn = Progress.State.None;
 	}
-	internal unsafe static void bwk(LanguageSupport* languageSupport)
+	internal unsafe static void InitializeDefaultAppDomain(LanguageSupport* languageSupport)
 	{
-		Module1.bxa((la*)languageSupport, "The C++ module failed to load while attempting to initialize the default appdomain.\n");
+		Module1.SetHeldMessage((la*)languageSupport, "The C++ module failed to load while attempting to initialize the default appdomain.\n");
 		Module1.bwb();
 	}
 	[DebuggerStepThrough]
-	internal unsafe static void bwo(LanguageSupport* languageSupport)
+	internal unsafe static void RegisterUnloadHandler(LanguageSupport* languageSupport)
 	{
-		Module1.bxa((la*)languageSupport, "The C++ module failed to load during registration for the unload events.\n");
-		Module1.caq(new EventHandler(Module1.bwt));
+		Module1.SetHeldMessage((la*)languageSupport, "The C++ module failed to load during registration for the unload events.\n");
+		Module1.caq(new EventHandler(Module1.OnDomainUnload));
 	}
-	internal static void bwq()
+	internal static void CallAppExitCallback()
 	{
 		Module1._app_exit_callback();
 	}
@@ -504,7 +504,7 @@ internal partial class Module1
 	/// Unload order: run the exit callbacks first, then, only if the CRT was started here, shut it
 	/// down and mark it uninitialized so a later load starts it again.
 	/// </summary>
-	internal unsafe static int bwr(void* cookie)
+	internal unsafe static int UninitializeDefaultDomain(void* cookie)
 	{
 		Module1._exit_callback();
 		Module1.arc = false;
@@ -523,7 +523,7 @@ internal partial class Module1
 	/// </summary>
 	[ReliabilityContract(Consistency.WillNotCorruptState, Cer.Success)]
 	[PrePrepareMethod]
-	internal static void bwt(object source, EventArgs arguments)
+	internal static void OnDomainUnload(object source, EventArgs arguments)
 	{
 		if (Module1.aqu != 0)
 		{
@@ -546,12 +546,12 @@ internal partial class Module1
 	/// </summary>
 	[DebuggerStepThrough]
 	[ReliabilityContract(Consistency.WillNotCorruptState, Cer.Success)]
-	internal unsafe static void bwu(LanguageSupport* languageSupport, Exception innerException)
+	internal unsafe static void CleanupAfterFailedLoad(LanguageSupport* languageSupport, Exception innerException)
 	{
 		try
 		{
 			bool isLastReference = Interlocked.Decrement(ref Module1.arf) == 0;
-			Module1.bwq();
+			Module1.CallAppExitCallback();
 			if (isLastReference)
 			{
 				Module1.bws();
@@ -568,7 +568,7 @@ internal partial class Module1
 	}
 	[DebuggerStepThrough]
 	[ReliabilityContract(Consistency.WillNotCorruptState, Cer.Success)]
-	internal unsafe static void bwv(LanguageSupport* languageSupport)
+	internal unsafe static void InitializeModule(LanguageSupport* languageSupport)
 	{
 		bool registered = false;
 		// The count is raised inside a finally block so it cannot be lost to an asynchronous
@@ -576,7 +576,7 @@ internal partial class Module1
 		RuntimeHelpers.PrepareConstrainedRegions();
 		try
 		{
-			Module1.bxa((la*)languageSupport, "The C++ module failed to load.\n");
+			Module1.SetHeldMessage((la*)languageSupport, "The C++ module failed to load.\n");
 			RuntimeHelpers.PrepareConstrainedRegions();
 			try
 			{
@@ -592,41 +592,41 @@ internal partial class Module1
 		{
 			if (registered)
 			{
-				Module1.bwu(languageSupport, ex);
+				Module1.CleanupAfterFailedLoad(languageSupport, ex);
 			}
 			// The message currently held in the holder describes the stage that failed, so it is
 			// passed along with the exception.
-			Module1.can(Module1.bxb((la*)languageSupport), ex);
+			Module1.can(Module1.GetHeldMessage((la*)languageSupport), ex);
 		}
 		catch
 		{
 			if (registered)
 			{
-				Module1.bwu(languageSupport, null);
+				Module1.CleanupAfterFailedLoad(languageSupport, null);
 			}
-			Module1.can(Module1.bxb((la*)languageSupport), (Exception)null);
+			Module1.can(Module1.GetHeldMessage((la*)languageSupport), (Exception)null);
 		}
 	}
-	internal unsafe static LanguageSupport* bww(LanguageSupport* languageSupport)
+	internal unsafe static LanguageSupport* InitLanguageSupport(LanguageSupport* languageSupport)
 	{
-		Module1.bwy((la*)languageSupport);
+		Module1.InitMessageHolder((la*)languageSupport);
 		return languageSupport;
 	}
-	internal unsafe static void bwx(LanguageSupport* languageSupport)
+	internal unsafe static void DestroyLanguageSupport(LanguageSupport* languageSupport)
 	{
-		Module1.bwz((la*)languageSupport);
+		Module1.FreeMessageHolder((la*)languageSupport);
 	}
 	[DebuggerStepThrough]
-	internal unsafe static la* bwy(la* holder)
+	internal unsafe static la* InitMessageHolder(la* holder)
 	{
 		// Allocates an empty normal GCHandle whose slot later holds a message string. It must be
-		// freed with bwz, or it leaks.
+		// freed with FreeMessageHolder, or it leaks.
 		IntPtr handle = (IntPtr)GCHandle.Alloc(null);
 		*(void**)holder = handle.ToPointer();
 		return holder;
 	}
 	[DebuggerStepThrough]
-	internal unsafe static void bwz(la* holder)
+	internal unsafe static void FreeMessageHolder(la* holder)
 	{
 		// Handles are read as 32-bit values, which assumes a 32-bit process.
 		IntPtr ptr = new IntPtr(*(int*)holder);
@@ -635,21 +635,21 @@ internal partial class Module1
 		*(int*)holder = 0;
 	}
 	[DebuggerStepThrough]
-	internal unsafe static la* bxa(la* holder, string t)
+	internal unsafe static la* SetHeldMessage(la* holder, string t)
 	{
 		IntPtr ptr = new IntPtr(*(int*)holder);
 		GCHandle gchandle = (GCHandle)ptr;
 		gchandle.Target = t;
 		return holder;
 	}
-	internal unsafe static string bxb(la* holder)
+	internal unsafe static string GetHeldMessage(la* holder)
 	{
 		IntPtr ptr = new IntPtr(*(int*)holder);
 		GCHandle gchandle = (GCHandle)ptr;
 		return (string)gchandle.Target;
 	}
 	[DebuggerStepThrough]
-	internal unsafe static ValueType bxd()
+	internal unsafe static ValueType GetSharedObjectHandle()
 	{
 		if (Module1.ars != null)
 		{
@@ -660,10 +660,10 @@ internal partial class Module1
 	}
 	[DebuggerStepThrough]
 	[return: MarshalAs(UnmanagedType.U1)]
-	internal static bool bxh()
+	internal static bool HasSharedObject()
 	{
 		int result;
-		if (Module1.bxf() == null)
+		if (Module1.GetSharedObject() == null)
 		{
 			result = 0;
 		}
@@ -675,34 +675,34 @@ internal partial class Module1
 	}
 	/// <summary>
 	/// Reference-counted setup: the first caller creates the shared object and resets the count,
-	/// and each caller adds one. bxk releases on the last decrement.
+	/// and each caller adds one. ReleaseSharedObjectReference releases on the last decrement.
 	/// </summary>
 	[DebuggerStepThrough]
-	internal unsafe static void bxi()
+	internal unsafe static void AddSharedObjectReference()
 	{
-		if (!Module1.bxh())
+		if (!Module1.HasSharedObject())
 		{
 			object value = new object();
 			Module1.ars = null;
-			Module1.bxe(value);
+			Module1.SetSharedObject(value);
 			Module1.art = 0;
 		}
 		Module1.art++;
 	}
 	[DebuggerStepThrough]
 	[return: MarshalAs(UnmanagedType.U1)]
-	internal static bool bxj()
+	internal static bool AcquireSharedObject()
 	{
-		Module1.bxi();
-		return Module1.bxh();
+		Module1.AddSharedObjectReference();
+		return Module1.HasSharedObject();
 	}
 	[DebuggerStepThrough]
-	internal static void bxk()
+	internal static void ReleaseSharedObjectReference()
 	{
 		Module1.art--;
 		if (Module1.art == 0)
 		{
-			Module1.bxg();
+			Module1.FreeSharedObject();
 		}
 	}
 	[DebuggerStepThrough]
@@ -710,7 +710,7 @@ internal partial class Module1
 	{
 		bool expected = true;
 		int result = 0;
-		if (Module1.bxj() == expected)
+		if (Module1.AcquireSharedObject() == expected)
 		{
 			// 128 bytes hold 32 four-byte encoded entries, which matches the capacity of 32 and
 			// the empty list where begin equals end.
@@ -726,7 +726,7 @@ internal partial class Module1
 	internal unsafe static int _initatexit_app_domain()
 	{
 		bool expected = true;
-		if (Module1.bxj() == expected)
+		if (Module1.AcquireSharedObject() == expected)
 		{
 			IntPtr intPtr = Marshal.AllocHGlobal(128);
 			Module1.__onexitbegin_app_domain = (delegate*<void>*)Module1._encode_pointer(intPtr.ToPointer());
@@ -736,15 +736,15 @@ internal partial class Module1
 		return 1;
 	}
 	[DebuggerStepThrough]
-	internal static ModuleHandle bxl()
+	internal static ModuleHandle ThisModuleHandle()
 	{
 		return typeof(ThisModule).Module.ModuleHandle;
 	}
 	[DebuggerStepThrough]
-	internal unsafe static delegate*<void*> bxm(delegate*<void*> methodToken)
+	internal unsafe static delegate*<void*> ResolveMethodToken(delegate*<void*> methodToken)
 	{
 		// The token is an int metadata token, not an address; it is resolved in this module to a
 		// callable pointer.
-		return (delegate*<void*>)Module1.bxl().ResolveMethodHandle((int)methodToken).GetFunctionPointer().ToPointer();
+		return (delegate*<void*>)Module1.ThisModuleHandle().ResolveMethodHandle((int)methodToken).GetFunctionPointer().ToPointer();
 	}
 }

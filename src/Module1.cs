@@ -4,7 +4,7 @@ using System.Runtime.InteropServices;
 internal partial class Module1
 {
 	[SpecialName]
-	internal unsafe static Vector3f* asd(Vector3f* a, Vector3f* rkVector)
+	internal unsafe static Vector3f* InitVector3f(Vector3f* a, Vector3f* rkVector)
 	{
 		*(float*)a = *(float*)rkVector;
 		*(float*)((nint)a + 4) = *(float*)((nint)rkVector + 4);
@@ -12,7 +12,7 @@ internal partial class Module1
 		return a;
 	}
 
-	internal unsafe static Vector3f* asd(Vector3f* a)
+	internal unsafe static Vector3f* InitVector3f(Vector3f* a)
 	{
 		*(float*)a = 0f;
 		*(float*)((nint)a + 4) = 0f;
@@ -20,7 +20,7 @@ internal partial class Module1
 		return a;
 	}
 
-	internal unsafe static Vector3f* asd(Vector3f* a, float fX, float fY, float fZ)
+	internal unsafe static Vector3f* InitVector3f(Vector3f* a, float fX, float fY, float fZ)
 	{
 		*(float*)a = fX;
 		*(float*)((nint)a + 4) = fY;
@@ -28,7 +28,7 @@ internal partial class Module1
 		return a;
 	}
 
-	internal unsafe static Vector3f* asi(Vector3f* a, Vector3f* rkVector)
+	internal unsafe static Vector3f* AssignVector3f(Vector3f* a, Vector3f* rkVector)
 	{
 		*(float*)a = *(float*)rkVector;
 		*(float*)((nint)a + 4) = *(float*)((nint)rkVector + 4);
@@ -39,7 +39,7 @@ internal partial class Module1
 	/// <summary>
 	/// Each component is summed in double and rounded once to float, so b may alias either input.
 	/// </summary>
-	internal unsafe static Vector3f* asj(Vector3f* a, Vector3f* b, Vector3f* rkVector)
+	internal unsafe static Vector3f* AddVector3f(Vector3f* a, Vector3f* b, Vector3f* rkVector)
 	{
 		*(float*)b = (float)((double)(*(float*)rkVector) + (double)(*(float*)a));
 		*(float*)((nint)b + 4) = (float)((double)(*(float*)((nint)rkVector + 4)) + (double)(*(float*)((nint)a + 4)));
@@ -47,7 +47,7 @@ internal partial class Module1
 		return b;
 	}
 
-	internal unsafe static Vector3f* ask(Vector3f* a, Vector3f* b, Vector3f* rkVector)
+	internal unsafe static Vector3f* MinusVector3f(Vector3f* a, Vector3f* b, Vector3f* rkVector)
 	{
 		*(float*)b = (float)((double)(*(float*)a) - (double)(*(float*)rkVector));
 		*(float*)((nint)b + 4) = (float)((double)(*(float*)((nint)a + 4)) - (double)(*(float*)((nint)rkVector + 4)));
@@ -58,7 +58,7 @@ internal partial class Module1
 	/// <summary>
 	/// Component-wise product, not a dot product. For example, (2,3,4) and (5,6,7) give (10,18,28).
 	/// </summary>
-	internal unsafe static Vector3f* asl(Vector3f* a, Vector3f* b, Vector3f* rhs)
+	internal unsafe static Vector3f* MultiplyVector3f(Vector3f* a, Vector3f* b, Vector3f* rhs)
 	{
 		*(float*)b = (float)((double)(*(float*)rhs) * (double)(*(float*)a));
 		*(float*)((nint)b + 4) = (float)((double)(*(float*)((nint)rhs + 4)) * (double)(*(float*)((nint)a + 4)));
@@ -70,7 +70,7 @@ internal partial class Module1
 	/// Multiplies by 1/fScalar instead of dividing three times. A zero fScalar gives an infinite
 	/// reciprocal, so nonzero components become infinite and zero components become NaN.
 	/// </summary>
-	internal unsafe static Vector3f* asm(Vector3f* a, Vector3f* b, float fScalar)
+	internal unsafe static Vector3f* DivideVector3f(Vector3f* a, Vector3f* b, float fScalar)
 	{
 		float reciprocal = (float)(1.0 / fScalar);
 		*(float*)b = (float)((double)(*(float*)a) * (double)reciprocal);
@@ -83,7 +83,7 @@ internal partial class Module1
 	/// Component-wise division. A zero component in rhs yields an infinity or a NaN in that slot
 	/// only.
 	/// </summary>
-	internal unsafe static Vector3f* asm(Vector3f* a, Vector3f* b, Vector3f* rhs)
+	internal unsafe static Vector3f* DivideVector3f(Vector3f* a, Vector3f* b, Vector3f* rhs)
 	{
 		*(float*)b = (float)((double)(*(float*)a) / (double)(*(float*)rhs));
 		*(float*)((nint)b + 4) = (float)((double)(*(float*)((nint)a + 4)) / (double)(*(float*)((nint)rhs + 4)));
@@ -91,7 +91,7 @@ internal partial class Module1
 		return b;
 	}
 
-	internal unsafe static Vector3f* ask(Vector3f* a, Vector3f* b)
+	internal unsafe static Vector3f* MinusVector3f(Vector3f* a, Vector3f* b)
 	{
 		*(float*)b = -*(float*)a;
 		*(float*)((nint)b + 4) = -*(float*)((nint)a + 4);
@@ -99,7 +99,7 @@ internal partial class Module1
 		return b;
 	}
 
-	internal unsafe static Vector3f* asn(Vector3f* a, Vector3f* rkVector)
+	internal unsafe static Vector3f* AddVector3fInPlace(Vector3f* a, Vector3f* rkVector)
 	{
 		*(float*)a = (float)((double)(*(float*)rkVector) + (double)(*(float*)a));
 		*(float*)((nint)a + 4) = (float)((double)(*(float*)((nint)rkVector + 4)) + (double)(*(float*)((nint)a + 4)));
@@ -107,7 +107,7 @@ internal partial class Module1
 		return a;
 	}
 
-	internal unsafe static Vector3f* aso(Vector3f* a, Vector3f* rkVector)
+	internal unsafe static Vector3f* SubtractVector3fInPlace(Vector3f* a, Vector3f* rkVector)
 	{
 		*(float*)a = (float)((double)(*(float*)a) - (double)(*(float*)rkVector));
 		*(float*)((nint)a + 4) = (float)((double)(*(float*)((nint)a + 4)) - (double)(*(float*)((nint)rkVector + 4)));
@@ -119,7 +119,7 @@ internal partial class Module1
 	/// Computes a × rkVector into b. For example, (1,0,0) × (0,1,0) = (0,0,1). If b aliases a or
 	/// rkVector, later components read already overwritten values.
 	/// </summary>
-	internal unsafe static Vector3f* asp(Vector3f* a, Vector3f* b, Vector3f* rkVector)
+	internal unsafe static Vector3f* CrossVector3f(Vector3f* a, Vector3f* b, Vector3f* rkVector)
 	{
 		*(float*)b = (float)((double)(*(float*)((nint)rkVector + 8)) * (double)(*(float*)((nint)a + 4)) - (double)(*(float*)((nint)rkVector + 4)) * (double)(*(float*)((nint)a + 8)));
 		*(float*)((nint)b + 4) = (float)((double)(*(float*)((nint)a + 8)) * (double)(*(float*)rkVector) - (double)(*(float*)((nint)rkVector + 8)) * (double)(*(float*)a));
@@ -127,14 +127,14 @@ internal partial class Module1
 		return b;
 	}
 
-	internal unsafe static Vector2f* asq(Vector2f* a, Vector2f* rkVector)
+	internal unsafe static Vector2f* AssignVector2f(Vector2f* a, Vector2f* rkVector)
 	{
 		*(float*)a = *(float*)rkVector;
 		*(float*)((nint)a + 4) = *(float*)((nint)rkVector + 4);
 		return a;
 	}
 
-	internal unsafe static Point3* asr(Point3* a, Point3* rkVector)
+	internal unsafe static Point3* AssignPoint3(Point3* a, Point3* rkVector)
 	{
 		*(int*)a = *(int*)rkVector;
 		*(int*)((nint)a + 4) = *(int*)((nint)rkVector + 4);
@@ -142,9 +142,9 @@ internal partial class Module1
 		return a;
 	}
 
-	internal unsafe static Point3* ass(Point3* a, Point3* b, Point3* rkVector)
+	internal unsafe static Point3* SubtractPoint3(Point3* a, Point3* b, Point3* rkVector)
 	{
-		byk(b);
+		InitPoint3(b);
 		*(int*)b = *(int*)a - *(int*)rkVector;
 		*(int*)((nint)b + 4) = *(int*)((nint)a + 4) - *(int*)((nint)rkVector + 4);
 		*(int*)((nint)b + 8) = *(int*)((nint)a + 8) - *(int*)((nint)rkVector + 8);
@@ -155,7 +155,7 @@ internal partial class Module1
 	/// Copies one int followed by two 3-float vectors, 28 bytes in all.
 	/// </summary>
 	[SpecialName]
-	internal unsafe static ObjVertex* ast(ObjVertex* a, ObjVertex* b)
+	internal unsafe static ObjVertex* InitObjVertex(ObjVertex* a, ObjVertex* b)
 	{
 		*(int*)a = *(int*)b;
 		*(float*)((nint)a + 4) = *(float*)((nint)b + 4);
@@ -181,12 +181,12 @@ internal partial class Module1
 	}
 
 	/// <summary>
-	/// Always runs atd. The object's memory is freed only when bit 0 of b is set, so a caller can
+	/// Always runs DestroyDeformableCell. The object's memory is freed only when bit 0 of b is set, so a caller can
 	/// tear down an object without releasing its storage.
 	/// </summary>
-	internal unsafe static void* asz(DeformableCell* a, uint b)
+	internal unsafe static void* DeleteDeformableCell(DeformableCell* a, uint b)
 	{
-		atd(a);
+		DestroyDeformableCell(a);
 		if ((b & 1u) != 0)
 		{
 			delete(a);
@@ -195,11 +195,11 @@ internal partial class Module1
 	}
 
 	/// <summary>
-	/// Same flag rule as asz: ate always runs, and delete happens only when bit 0 is set.
+	/// Same flag rule as DeleteDeformableCell: DestroyDeformableVertexGroup always runs, and delete happens only when bit 0 is set.
 	/// </summary>
-	internal unsafe static void* ata(DeformableVertexGroup* a, uint b)
+	internal unsafe static void* DeleteDeformableVertexGroup(DeformableVertexGroup* a, uint b)
 	{
-		ate(a);
+		DestroyDeformableVertexGroup(a);
 		if ((b & 1u) != 0)
 		{
 			delete(a);
@@ -210,7 +210,7 @@ internal partial class Module1
 	/// <summary>
 	/// Copies six floats, the two corners stored at offsets 0 and 12.
 	/// </summary>
-	internal unsafe static BoundingBox* atg(BoundingBox* a, BoundingBox* b)
+	internal unsafe static BoundingBox* AssignBoundingBox(BoundingBox* a, BoundingBox* b)
 	{
 		*(float*)a = *(float*)b;
 		*(float*)((nint)a + 4) = *(float*)((nint)b + 4);
@@ -222,11 +222,11 @@ internal partial class Module1
 	}
 
 	/// <summary>
-	/// Clears two 3-float vectors at offsets 16 and 28 after byk sets up the point at offset 4.
+	/// Clears two 3-float vectors at offsets 16 and 28 after InitPoint3 sets up the point at offset 4.
 	/// </summary>
-	internal unsafe static DeformableCellCorner* ati(DeformableCellCorner* a)
+	internal unsafe static DeformableCellCorner* InitDeformableCellCorner(DeformableCellCorner* a)
 	{
-		byk((Point3*)((nint)a + 4));
+		InitPoint3((Point3*)((nint)a + 4));
 		*(float*)((nint)a + 16) = 0f;
 		*(float*)((nint)a + 16 + 4) = 0f;
 		*(float*)((nint)a + 16 + 8) = 0f;
@@ -240,7 +240,7 @@ internal partial class Module1
 	/// Builds an iterator at the first element: the owner is copied from offset 0 and the position
 	/// from offset 12.
 	/// </summary>
-	internal unsafe static std.cg* auc(std.cl* a, std.cg* b)
+	internal unsafe static std.cg* CellPointerVectorBegin(std.cl* a, std.cg* b)
 	{
 		Cell** first = (Cell**)(*(int*)((nint)a + 12));
 		*(int*)b = 0;
@@ -255,7 +255,7 @@ internal partial class Module1
 		return b;
 	}
 
-	internal unsafe static std.cg* aud(std.cl* a, std.cg* b)
+	internal unsafe static std.cg* CellPointerVectorEnd(std.cl* a, std.cg* b)
 	{
 		Cell** last = (Cell**)(*(int*)((nint)a + 16));
 		*(int*)b = 0;
@@ -270,14 +270,14 @@ internal partial class Module1
 		return b;
 	}
 
-	internal unsafe static uint aue(std.cl* a)
+	internal unsafe static uint CellPointerVectorSize(std.cl* a)
 	{
 		// Element count is the byte span between last (offset 16) and first (offset 12) divided by
 		// 4, since each slot is a 4-byte pointer. For example, a span of 12 bytes gives 3.
 		return (uint)(*(int*)((nint)a + 16) - *(int*)((nint)a + 12) >> 2);
 	}
 
-	internal unsafe static std.cu* aug(std.ct* a, std.cu* b)
+	internal unsafe static std.cu* SubmeshPointerVectorBegin(std.ct* a, std.cu* b)
 	{
 		ObjSubmesh** first = (ObjSubmesh**)(*(int*)((nint)a + 12));
 		*(int*)b = 0;
@@ -290,7 +290,7 @@ internal partial class Module1
 		return b;
 	}
 
-	internal unsafe static std.cu* auh(std.ct* a, std.cu* b)
+	internal unsafe static std.cu* SubmeshPointerVectorEnd(std.ct* a, std.cu* b)
 	{
 		ObjSubmesh** last = (ObjSubmesh**)(*(int*)((nint)a + 16));
 		*(int*)b = 0;
@@ -303,7 +303,7 @@ internal partial class Module1
 		return b;
 	}
 
-	internal unsafe static std.cw* aui(std.cv* a, std.cw* b)
+	internal unsafe static std.cw* TrianglePointerVectorBegin(std.cv* a, std.cw* b)
 	{
 		ObjTriangle** first = (ObjTriangle**)(*(int*)((nint)a + 12));
 		*(int*)b = 0;
@@ -316,7 +316,7 @@ internal partial class Module1
 		return b;
 	}
 
-	internal unsafe static std.cw* auj(std.cv* a, std.cw* b)
+	internal unsafe static std.cw* TrianglePointerVectorEnd(std.cv* a, std.cw* b)
 	{
 		ObjTriangle** last = (ObjTriangle**)(*(int*)((nint)a + 16));
 		*(int*)b = 0;
@@ -329,7 +329,7 @@ internal partial class Module1
 		return b;
 	}
 
-	internal unsafe static std.cy* aum(std.cx* a, std.cy* b)
+	internal unsafe static std.cy* DeformableTrianglePointerVectorBegin(std.cx* a, std.cy* b)
 	{
 		DeformableTriangle** first = (DeformableTriangle**)(*(int*)((nint)a + 12));
 		*(int*)b = 0;
@@ -342,7 +342,7 @@ internal partial class Module1
 		return b;
 	}
 
-	internal unsafe static std.cy* aun(std.cx* a, std.cy* b)
+	internal unsafe static std.cy* DeformableTrianglePointerVectorEnd(std.cx* a, std.cy* b)
 	{
 		DeformableTriangle** last = (DeformableTriangle**)(*(int*)((nint)a + 16));
 		*(int*)b = 0;
@@ -355,20 +355,20 @@ internal partial class Module1
 		return b;
 	}
 
-	internal unsafe static uint auo(std.cx* a)
+	internal unsafe static uint DeformableTrianglePointerVectorSize(std.cx* a)
 	{
-		// Same count rule as aue: a byte span of 20 bytes gives 5 triangles.
+		// Same count rule as CellPointerVectorSize: a byte span of 20 bytes gives 5 triangles.
 		return (uint)(*(int*)((nint)a + 16) - *(int*)((nint)a + 12) >> 2);
 	}
 	
 	[return: MarshalAs(UnmanagedType.U1)]
-	internal unsafe static bool aup(std.cx* a) {
+	internal unsafe static bool DeformableTrianglePointerVectorEmpty(std.cx* a) {
 		// The list is empty when its first and last pointers match. Masking the byte difference
 		// with -4 ignores a stray 1–3 bytes, so a 2-byte gap also counts as empty.
 		return (byte)((*(int*)((nint)a + 16) - *(int*)((nint)a + 12) & -4) == 0 ? 1 : 0) != 0;
 	}
 
-	internal unsafe static std.da* auu(std.cz* a, std.da* b)
+	internal unsafe static std.da* DeformableVertexPointerVectorBegin(std.cz* a, std.da* b)
 	{
 		DeformableVertex** first = (DeformableVertex**)(*(int*)((nint)a + 12));
 		*(int*)b = 0;
@@ -381,7 +381,7 @@ internal partial class Module1
 		return b;
 	}
 
-	internal unsafe static std.da* auv(std.cz* a, std.da* b)
+	internal unsafe static std.da* DeformableVertexPointerVectorEnd(std.cz* a, std.da* b)
 	{
 		DeformableVertex** last = (DeformableVertex**)(*(int*)((nint)a + 16));
 		*(int*)b = 0;
@@ -394,7 +394,7 @@ internal partial class Module1
 		return b;
 	}
 
-	internal unsafe static std.de* ava(std.dd* a, std.de* b)
+	internal unsafe static std.de* DigraphNodePointerVectorBegin(std.dd* a, std.de* b)
 	{
 		DigraphNode** first = (DigraphNode**)(*(int*)((nint)a + 12));
 		*(int*)b = 0;
@@ -407,7 +407,7 @@ internal partial class Module1
 		return b;
 	}
 
-	internal unsafe static std.de* avb(std.dd* a, std.de* b)
+	internal unsafe static std.de* DigraphNodePointerVectorEnd(std.dd* a, std.de* b)
 	{
 		DigraphNode** last = (DigraphNode**)(*(int*)((nint)a + 16));
 		*(int*)b = 0;
@@ -421,7 +421,7 @@ internal partial class Module1
 	}
 
 	[return: MarshalAs(UnmanagedType.U1)]
-	internal unsafe static bool avg(std.dh* a, std.dh* _Right)
+	internal unsafe static bool IteratorNotEqual(std.dh* a, std.dh* _Right)
 	{
 		uint proxy = (uint)(*(int*)a);
 		int hasProxy;
@@ -444,7 +444,7 @@ internal partial class Module1
 		return (byte)((byte)((*(int*)((nint)a + 4) == *(int*)((nint)_Right + 4)) ? 1 : 0) == 0 ? 1 : 0) != 0;
 	}
 
-	internal unsafe static std.dk* avj(std.dj* a, std.dk* b)
+	internal unsafe static std.dk* DeformableCellPointerVectorBegin(std.dj* a, std.dk* b)
 	{
 		DeformableCell** first = (DeformableCell**)(*(int*)((nint)a + 12));
 		*(int*)b = 0;
@@ -457,7 +457,7 @@ internal partial class Module1
 		return b;
 	}
 
-	internal unsafe static std.dk* avk(std.dj* a, std.dk* b)
+	internal unsafe static std.dk* DeformableCellPointerVectorEnd(std.dj* a, std.dk* b)
 	{
 		DeformableCell** last = (DeformableCell**)(*(int*)((nint)a + 16));
 		*(int*)b = 0;
@@ -470,7 +470,7 @@ internal partial class Module1
 		return b;
 	}
 
-	internal unsafe static std.dm* avp(std.dl* a, std.dm* b)
+	internal unsafe static std.dm* DeformableSubmeshPointerVectorBegin(std.dl* a, std.dm* b)
 	{
 		DeformableSubmesh** first = (DeformableSubmesh**)(*(int*)((nint)a + 12));
 		*(int*)b = 0;
@@ -483,7 +483,7 @@ internal partial class Module1
 		return b;
 	}
 
-	internal unsafe static std.dm* avq(std.dl* a, std.dm* b)
+	internal unsafe static std.dm* DeformableSubmeshPointerVectorEnd(std.dl* a, std.dm* b)
 	{
 		DeformableSubmesh** last = (DeformableSubmesh**)(*(int*)((nint)a + 16));
 		*(int*)b = 0;
@@ -499,7 +499,7 @@ internal partial class Module1
 	/// <summary>
 	/// The iterator's position is the head node stored at offset 24, so it starts at the sentinel.
 	/// </summary>
-	internal unsafe static std.cc.iterator* avu(std.cc* a, std.cc.iterator* b)
+	internal unsafe static std.cc.iterator* Vector3fMapEnd(std.cc* a, std.cc.iterator* b)
 	{
 		*(int*)((nint)b + 4) = *(int*)((nint)a + 24);
 		*(int*)b = *(int*)a;
@@ -507,7 +507,7 @@ internal partial class Module1
 	}
 
 	[return: MarshalAs(UnmanagedType.U1)]
-	internal unsafe static bool awa(std.bv* a, std.bv* _Right)
+	internal unsafe static bool IteratorNotEqual(std.bv* a, std.bv* _Right)
 	{
 		uint proxy = (uint)(*(int*)a);
 		int hasProxy;
@@ -527,7 +527,7 @@ internal partial class Module1
 	}
 
 	[return: MarshalAs(UnmanagedType.U1)]
-	internal unsafe static bool awd(std.bx* a, std.bx* _Right)
+	internal unsafe static bool IteratorNotEqual(std.bx* a, std.bx* _Right)
 	{
 		uint proxy = (uint)(*(int*)a);
 		int hasProxy;
@@ -547,7 +547,7 @@ internal partial class Module1
 	}
 
 	[return: MarshalAs(UnmanagedType.U1)]
-	internal unsafe static bool awg(std.bu* a, std.bu* _Right)
+	internal unsafe static bool IteratorNotEqual(std.bu* a, std.bu* _Right)
 	{
 		uint proxy = (uint)(*(int*)a);
 		int hasProxy;
@@ -567,7 +567,7 @@ internal partial class Module1
 	}
 
 	[return: MarshalAs(UnmanagedType.U1)]
-	internal unsafe static bool awj(std.dr* a, std.dr* _Right)
+	internal unsafe static bool IteratorNotEqual(std.dr* a, std.dr* _Right)
 	{
 		uint proxy = (uint)(*(int*)a);
 		int hasProxy;
@@ -587,7 +587,7 @@ internal partial class Module1
 	}
 
 	[return: MarshalAs(UnmanagedType.U1)]
-	internal unsafe static bool awl(std.bw* a, std.bw* _Right)
+	internal unsafe static bool IteratorNotEqual(std.bw* a, std.bw* _Right)
 	{
 		uint proxy = (uint)(*(int*)a);
 		int hasProxy;
@@ -616,7 +616,7 @@ internal partial class Module1
 	}
 
 	[return: MarshalAs(UnmanagedType.U1)]
-	internal unsafe static bool awn(std.cc.const_iterator* a, std.cc.const_iterator* _Right)
+	internal unsafe static bool IteratorNotEqual(std.cc.const_iterator* a, std.cc.const_iterator* _Right)
 	{
 		uint proxy = (uint)(*(int*)a);
 		int hasProxy;
@@ -636,7 +636,7 @@ internal partial class Module1
 	}
 
 	[return: MarshalAs(UnmanagedType.U1)]
-	internal unsafe static bool awq(std.dt* a, std.dt* _Right)
+	internal unsafe static bool IteratorNotEqual(std.dt* a, std.dt* _Right)
 	{
 		uint proxy = (uint)(*(int*)a);
 		int hasProxy;
@@ -656,7 +656,7 @@ internal partial class Module1
 	}
 
 	[return: MarshalAs(UnmanagedType.U1)]
-	internal unsafe static bool awt(std.du* a, std.du* _Right)
+	internal unsafe static bool IteratorNotEqual(std.du* a, std.du* _Right)
 	{
 		uint proxy = (uint)(*(int*)a);
 		int hasProxy;
@@ -676,7 +676,7 @@ internal partial class Module1
 	}
 
 	[return: MarshalAs(UnmanagedType.U1)]
-	internal unsafe static bool awz(std.ch* a, std.ch* _Right)
+	internal unsafe static bool IteratorNotEqual(std.ch* a, std.ch* _Right)
 	{
 		uint proxy = (uint)(*(int*)a);
 		int hasProxy;
@@ -695,7 +695,7 @@ internal partial class Module1
 		return (byte)((byte)((*(int*)((nint)a + 4) == *(int*)((nint)_Right + 4)) ? 1 : 0) == 0 ? 1 : 0) != 0;
 	}
 
-	internal unsafe static std.dw* axc(std.dv* a, std.dw* b)
+	internal unsafe static std.dw* DeformableCellFacePointerVectorBegin(std.dv* a, std.dw* b)
 	{
 		DeformableCellFace** first = (DeformableCellFace**)(*(int*)((nint)a + 12));
 		*(int*)b = 0;
@@ -708,7 +708,7 @@ internal partial class Module1
 		return b;
 	}
 
-	internal unsafe static std.dw* axd(std.dv* a, std.dw* b)
+	internal unsafe static std.dw* DeformableCellFacePointerVectorEnd(std.dv* a, std.dw* b)
 	{
 		DeformableCellFace** last = (DeformableCellFace**)(*(int*)((nint)a + 16));
 		*(int*)b = 0;
@@ -722,7 +722,7 @@ internal partial class Module1
 	}
 
 	[return: MarshalAs(UnmanagedType.U1)]
-	internal unsafe static bool axh(std.ca* a, std.ca* _Right)
+	internal unsafe static bool IteratorNotEqual(std.ca* a, std.ca* _Right)
 	{
 		uint proxy = (uint)(*(int*)a);
 		int hasProxy;
@@ -745,62 +745,62 @@ internal partial class Module1
 	/// Frees the block whose address is stored in the first word. The stored address is left in
 	/// place afterward.
 	/// </summary>
-	internal unsafe static void axk(std.ea* a)
+	internal unsafe static void DeleteOwnedBlock(std.ea* a)
 	{
 		delete(*(int*)a);
 	}
 
-	internal unsafe static void axl(std.ec* a)
+	internal unsafe static void DeleteOwnedBlock(std.ec* a)
 	{
 		delete(*(int*)a);
 	}
 
-	internal unsafe static void axm(std.ed* a)
+	internal unsafe static void DeleteOwnedBlock(std.ed* a)
 	{
 		delete(*(int*)a);
 	}
 
-	internal unsafe static void axn(std.ef* a)
+	internal unsafe static void DeleteOwnedBlock(std.ef* a)
 	{
 		delete(*(int*)a);
 	}
 
-	internal unsafe static void axo(std.eh* a)
+	internal unsafe static void DeleteOwnedBlock(std.eh* a)
 	{
 		delete(*(int*)a);
 	}
 
-	internal unsafe static void axp(std.ej* a)
+	internal unsafe static void DeleteOwnedBlock(std.ej* a)
 	{
 		delete(*(int*)a);
 	}
 
-	internal unsafe static void axq(std.el* a)
+	internal unsafe static void DeleteOwnedBlock(std.el* a)
 	{
 		delete(*(int*)a);
 	}
 
-	internal unsafe static void axr(std.em* a)
+	internal unsafe static void DeleteOwnedBlock(std.em* a)
 	{
 		delete(*(int*)a);
 	}
 
-	internal unsafe static void axs(std.en* a)
+	internal unsafe static void DeleteOwnedBlock(std.en* a)
 	{
 		delete(*(int*)a);
 	}
 
-	internal unsafe static void axt(std.ep* a)
+	internal unsafe static void DeleteOwnedBlock(std.ep* a)
 	{
 		delete(*(int*)a);
 	}
 
-	internal unsafe static void axu(std.er* a)
+	internal unsafe static void DeleteOwnedBlock(std.er* a)
 	{
 		delete(*(int*)a);
 	}
 
-	internal unsafe static void axv(std.es* a)
+	internal unsafe static void DeleteOwnedBlock(std.es* a)
 	{
 		delete(*(int*)a);
 	}
@@ -810,7 +810,7 @@ internal partial class Module1
 	/// this a strict ordering.
 	/// </summary>
 	[return: MarshalAs(UnmanagedType.U1)]
-	internal unsafe static bool axw(std.cf* a, Point3* _Left, Point3* _Right)
+	internal unsafe static bool Point3Less(std.cf* a, Point3* _Left, Point3* _Right)
 	{
 		byte isLess;
 		int rightY, leftY, rightX;
@@ -848,7 +848,7 @@ internal partial class Module1
 	/// Writes the same pointer value into _Count consecutive slots and returns the slot just past
 	/// the last one written.
 	/// </summary>
-	internal unsafe static DeformableTriangle** aya(std.cx* a, DeformableTriangle** _Ptr, uint _Count, DeformableTriangle** _Val)
+	internal unsafe static DeformableTriangle** FillDeformableTrianglePointers(std.cx* a, DeformableTriangle** _Ptr, uint _Count, DeformableTriangle** _Val)
 	{
 		DeformableTriangle** cursor;
 		uint remaining = _Count;
@@ -874,7 +874,7 @@ internal partial class Module1
 	/// capacity.
 	/// </summary>
 	[return: MarshalAs(UnmanagedType.U1)]
-	internal unsafe static bool ayc(std.dd* a, uint _Capacity)
+	internal unsafe static bool BuyDigraphNodePointerStorage(std.dd* a, uint _Capacity)
 	{
 		*(int*)((nint)a + 12) = 0;
 		*(int*)((nint)a + 16) = 0;
@@ -895,7 +895,7 @@ internal partial class Module1
 			// After allocation, first and last both point at the start and the end-of-storage
 			// pointer is capacity*4 bytes on. For example, a capacity of 8 puts it 32 bytes past
 			// the buffer.
-			DigraphNode** buffer = (DigraphNode**)azr((std.ee*)((nint)a + 8), _Capacity);
+			DigraphNode** buffer = (DigraphNode**)Allocate((std.ee*)((nint)a + 8), _Capacity);
 			*(int*)((nint)a + 12) = (int)buffer;
 			*(int*)((nint)a + 16) = (int)buffer;
 			*(int*)((nint)a + 20) = (int)((int)_Capacity * 4 + (nint)buffer);
@@ -908,7 +908,7 @@ internal partial class Module1
 	/// Frees the buffer only when it is nonzero, then zeroes all three pointers, so calling this
 	/// twice frees nothing twice.
 	/// </summary>
-	internal unsafe static void ayd(std.dd* a)
+	internal unsafe static void TidyDigraphNodePointerVector(std.dd* a)
 	{
 		uint buffer = (uint)(*(int*)((nint)a + 12));
 		if (buffer != 0)
@@ -921,11 +921,11 @@ internal partial class Module1
 	}
 
 	/// <summary>
-	/// Same layout rule as ayc, for edge pointers. The pointers are zeroed first and the method
+	/// Same layout rule as BuyDigraphNodePointerStorage, for edge pointers. The pointers are zeroed first and the method
 	/// returns false for zero capacity.
 	/// </summary>
 	[return: MarshalAs(UnmanagedType.U1)]
-	internal unsafe static bool aye(std.df* a, uint _Capacity)
+	internal unsafe static bool BuyDigraphEdgePointerStorage(std.df* a, uint _Capacity)
 	{
 		*(int*)((nint)a + 12) = 0;
 		*(int*)((nint)a + 16) = 0;
@@ -937,12 +937,12 @@ internal partial class Module1
 		}
 		else
 		{
-			// Same size limit as in ayc. azs is reached before azu is asked for memory.
+			// Same size limit as in BuyDigraphNodePointerStorage. azs is reached before Allocate is asked for memory.
 			if (_Capacity > 1073741823)
 			{
 				azs();
 			}
-			DigraphEdge** buffer = (DigraphEdge**)azu((std.eg*)((nint)a + 8), _Capacity);
+			DigraphEdge** buffer = (DigraphEdge**)Allocate((std.eg*)((nint)a + 8), _Capacity);
 			*(int*)((nint)a + 12) = (int)buffer;
 			*(int*)((nint)a + 16) = (int)buffer;
 			*(int*)((nint)a + 20) = (int)((int)_Capacity * 4 + (nint)buffer);
@@ -952,9 +952,9 @@ internal partial class Module1
 	}
 
 	/// <summary>
-	/// Same release rule as ayd: a second call finds a null buffer and only rezeroes.
+	/// Same release rule as TidyDigraphNodePointerVector: a second call finds a null buffer and only rezeroes.
 	/// </summary>
-	internal unsafe static void ayf(std.df* a)
+	internal unsafe static void TidyDigraphEdgePointerVector(std.df* a)
 	{
 		uint buffer = (uint)(*(int*)((nint)a + 12));
 		if (buffer != 0)
@@ -967,9 +967,9 @@ internal partial class Module1
 	}
 
 	/// <summary>
-	/// Same fill rule as aya, for cell pointers.
+	/// Same fill rule as FillDeformableTrianglePointers, for cell pointers.
 	/// </summary>
-	internal unsafe static DeformableCell** ayi(std.dj* a, DeformableCell** _Ptr, uint _Count, DeformableCell** _Val)
+	internal unsafe static DeformableCell** FillDeformableCellPointers(std.dj* a, DeformableCell** _Ptr, uint _Count, DeformableCell** _Val)
 	{
 		DeformableCell** cursor;
 		uint remaining = _Count;
@@ -988,9 +988,9 @@ internal partial class Module1
 	}
 
 	/// <summary>
-	/// Same fill rule as aya, for submesh pointers.
+	/// Same fill rule as FillDeformableTrianglePointers, for submesh pointers.
 	/// </summary>
-	internal unsafe static DeformableSubmesh** ayk(std.dl* a, DeformableSubmesh** _Ptr, uint _Count, DeformableSubmesh** _Val)
+	internal unsafe static DeformableSubmesh** FillDeformableSubmeshPointers(std.dl* a, DeformableSubmesh** _Ptr, uint _Count, DeformableSubmesh** _Val)
 	{
 		DeformableSubmesh** cursor;
 		uint remaining = _Count;
@@ -1012,7 +1012,7 @@ internal partial class Module1
 	/// Frees the whole subtree below _Rootnode and leaves the sentinel in place. Clearing the
 	/// head's links is left to the caller.
 	/// </summary>
-	internal unsafe static void ayl(std.cc* a, std.et._Node* _Rootnode)
+	internal unsafe static void EraseVector3fMapSubtree(std.cc* a, std.et._Node* _Rootnode)
 	{
 		std.et._Node* node = _Rootnode;
 		// A nonzero byte at offset 29 marks the sentinel node. The walk stops there and never
@@ -1024,7 +1024,7 @@ internal partial class Module1
 				// Recursion goes into the child at offset 8 while the loop follows the child at
 				// offset 0. Stack depth grows only with the length of the offset-8 chains, not
 				// with the whole tree size.
-				ayl(a, *(std.et._Node**)((nint)node + 8));
+				EraseVector3fMapSubtree(a, *(std.et._Node**)((nint)node + 8));
 				node = *(std.et._Node**)node;
 				// Each pass frees the node it just left. The loop moves to the child at offset 0
 				// first and then deletes the old node, so neither child pointer is read from freed
@@ -1036,23 +1036,23 @@ internal partial class Module1
 		}
 	}
 
-	internal unsafe static std.et._Node** aym(std.cc* a)
+	internal unsafe static std.et._Node** Vector3fMapRightmostSlot(std.cc* a)
 	{
 		// The head node's field at offset 8 holds one end of the tree.
 		return (std.et._Node**)(*(int*)((nint)a + 24) + 8);
 	}
 
-	internal unsafe static std.et._Node** ayn(std.cc* a)
+	internal unsafe static std.et._Node** Vector3fMapRootSlot(std.cc* a)
 	{
 		// The head node's field at offset 4 holds the root link.
 		return (std.et._Node**)(*(int*)((nint)a + 24) + 4);
 	}
 
 	/// <summary>
-	/// Each Digraph in the range is handed to asv before the block itself is freed. A null first
+	/// Each Digraph in the range is handed to DestroyDigraph before the block itself is freed. A null first
 	/// pointer skips both steps, and the pointers are zeroed either way.
 	/// </summary>
-	internal unsafe static void ayp(std.dn* a)
+	internal unsafe static void TidyDigraphVector(std.dn* a)
 	{
 		uint first = (uint)(*(int*)((nint)a + 12));
 		if (first != 0)
@@ -1062,7 +1062,7 @@ internal partial class Module1
 			// multiple of 48 past the first.
 			for (Digraph* current = (Digraph*)first; current != end; current = (Digraph*)((nint)current + 48))
 			{
-				asv(current);
+				DestroyDigraph(current);
 			}
 			delete(*(int*)((nint)a + 12));
 		}
@@ -1075,7 +1075,7 @@ internal partial class Module1
 	/// The comparison is left wholly to bya. The container argument is not used.
 	/// </summary>
 	[return: MarshalAs(UnmanagedType.U1)]
-	internal unsafe static bool ayq(std.ev* a, std.at* _Left, std.at* _Right)
+	internal unsafe static bool StringLess(std.ev* a, std.at* _Left, std.at* _Right)
 	{
 		return bya(_Left, _Right);
 	}

@@ -15,7 +15,7 @@ internal struct ObjVertex
 	/// change must update each offset here.
 	/// </summary>
 	[SpecialName]
-	public unsafe static void cax(ObjVertex* target, ObjVertex* source)
+	public unsafe static void Assign(ObjVertex* target, ObjVertex* source)
 	{
 		*(int*)((byte*)target) = *(int*)((byte*)source);
 		*(float*)((byte*)target + 4) = *(float*)((byte*)source + 4);

@@ -14,11 +14,11 @@ using Microsoft.VisualC;
 internal struct Point3
 {
 	/// <summary>
-	/// Copy assignment, handed to byk.
+	/// Copy assignment, handed to InitPoint3.
 	/// </summary>
 	[SpecialName]
-	public unsafe static void caw(Point3* target, Point3* source)
+	public unsafe static void Assign(Point3* target, Point3* source)
 	{
-		Module1.byk(target, source);
+		Module1.InitPoint3(target, source);
 	}
 }

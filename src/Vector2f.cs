@@ -14,7 +14,7 @@ internal struct Vector2f
 	/// Copies both floats of the 8-byte vector.
 	/// </summary>
 	[SpecialName]
-	public unsafe static void cat(Vector2f* target, Vector2f* source)
+	public unsafe static void Assign(Vector2f* target, Vector2f* source)
 	{
 		*(float*)((byte*)target) = *(float*)((byte*)source);
 		*(float*)((byte*)target + 4) = *(float*)((byte*)source + 4);

@@ -14,7 +14,7 @@ internal struct Vector3f
 	/// Copies x, y and z in turn; the struct is 12 bytes.
 	/// </summary>
 	[SpecialName]
-	public unsafe static void cas(Vector3f* target, Vector3f* source)
+	public unsafe static void Assign(Vector3f* target, Vector3f* source)
 	{
 		*(float*)((byte*)target) = *(float*)((byte*)source);
 		*(float*)((byte*)target + 4) = *(float*)((byte*)source + 4);
