@@ -27,7 +27,7 @@ internal partial class Module1
 		{
 			Module1.memmove_s((void*)_Dest, (uint)byteCount, (void*)_First, (uint)byteCount);
 		}
-		return (DigraphEdge**)(void*)(byte*)end;
+		return (DigraphEdge**)end;
 	}
 	/// <summary>
 	/// Same forward copy as CopyDigraphEdgePointers, used by a container; the container argument is never read.
@@ -41,7 +41,7 @@ internal partial class Module1
 		{
 			Module1.memmove_s((void*)_Ptr, (uint)byteCount, (void*)_First, (uint)byteCount);
 		}
-		return (DigraphEdge**)(void*)(byte*)end;
+		return (DigraphEdge**)end;
 	}
 	internal unsafe static DigraphNode** MoveDigraphNodePointersInto(std.dd* container, DigraphNode** _First, DigraphNode** _Last, DigraphNode** _Ptr)
 	{
@@ -52,7 +52,7 @@ internal partial class Module1
 		{
 			Module1.memmove_s((void*)_Ptr, (uint)byteCount, (void*)_First, (uint)byteCount);
 		}
-		return (DigraphNode**)(void*)(byte*)end;
+		return (DigraphNode**)end;
 	}
 	/// <summary>
 	/// Copies [_First, _Last) so that it ends at _Dest and returns the new start. For example, 3
@@ -62,7 +62,7 @@ internal partial class Module1
 	{
 		int count = (int)((byte*)_Last - (byte*)_First >> 2);
 		int byteCount = count * 4;
-		DigraphNode** start = (DigraphNode**)((byte*)((byte*)_Dest - byteCount));
+		DigraphNode** start = (DigraphNode**)((byte*)_Dest - byteCount);
 		if (count > 0)
 		{
 			Module1.memmove_s((void*)start, (uint)byteCount, (void*)_First, (uint)byteCount);
@@ -78,13 +78,13 @@ internal partial class Module1
 		{
 			Module1.memmove_s((void*)_Ptr, (uint)byteCount, (void*)_First, (uint)byteCount);
 		}
-		return (DigraphEdge**)(void*)(byte*)end;
+		return (DigraphEdge**)end;
 	}
 	internal unsafe static DigraphEdge** CopyDigraphEdgePointersBackward(DigraphEdge** _First, DigraphEdge** _Last, DigraphEdge** _Dest)
 	{
 		int count = (int)((byte*)_Last - (byte*)_First >> 2);
 		int byteCount = count * 4;
-		DigraphEdge** start = (DigraphEdge**)((byte*)((byte*)_Dest - byteCount));
+		DigraphEdge** start = (DigraphEdge**)((byte*)_Dest - byteCount);
 		if (count > 0)
 		{
 			Module1.memmove_s((void*)start, (uint)byteCount, (void*)_First, (uint)byteCount);
@@ -310,13 +310,13 @@ internal partial class Module1
 		{
 			Module1.memmove_s((void*)_Ptr, (uint)byteCount, (void*)_First, (uint)byteCount);
 		}
-		return (DeformableVertex**)(void*)(byte*)end;
+		return (DeformableVertex**)end;
 	}
 	internal unsafe static DeformableVertex** CopyDeformableVertexPointersBackward(DeformableVertex** _First, DeformableVertex** _Last, DeformableVertex** _Dest)
 	{
 		int count = (int)((byte*)_Last - (byte*)_First >> 2);
 		int byteCount = count * 4;
-		DeformableVertex** start = (DeformableVertex**)((byte*)((byte*)_Dest - byteCount));
+		DeformableVertex** start = (DeformableVertex**)((byte*)_Dest - byteCount);
 		if (count > 0)
 		{
 			Module1.memmove_s((void*)start, (uint)byteCount, (void*)_First, (uint)byteCount);
@@ -382,7 +382,7 @@ internal partial class Module1
 		{
 			Module1.memmove_s((void*)_Ptr, (uint)byteCount, (void*)_First, (uint)byteCount);
 		}
-		return (int*)(void*)(byte*)end;
+		return (int*)end;
 	}
 	/// <summary>
 	/// Same as CopyDigraphNodePointersBackward for int. Pointer subtraction already counts elements here.
@@ -391,7 +391,7 @@ internal partial class Module1
 	{
 		int count = (int)(_Last - _First);
 		int byteCount = count * 4;
-		int* start = (int*)((byte*)((byte*)_Dest - byteCount));
+		int* start = (int*)((byte*)_Dest - byteCount);
 		if (count > 0)
 		{
 			Module1.memmove_s((void*)start, (uint)byteCount, (void*)_First, (uint)byteCount);
@@ -446,16 +446,7 @@ internal partial class Module1
 	[return: MarshalAs(UnmanagedType.U1)]
 	internal static bool InitializationNeeded()
 	{
-		int result;
-		if ((Module1.bvy() && !Module1.arc) || (Module1.bvz() && !Module1.are && Module1.__native_startup_state == __enative_startup_state.__uninitialized))
-		{
-			result = 1;
-		}
-		else
-		{
-			result = 0;
-		}
-		return (byte)result != 0;
+		return (Module1.bvy() && !Module1.arc) || (Module1.bvz() && !Module1.are && Module1.__native_startup_state == __enative_startup_state.__uninitialized);
 	}
 	internal static void bwc()
 	{
@@ -662,16 +653,7 @@ internal partial class Module1
 	[return: MarshalAs(UnmanagedType.U1)]
 	internal static bool HasSharedObject()
 	{
-		int result;
-		if (Module1.GetSharedObject() == null)
-		{
-			result = 0;
-		}
-		else
-		{
-			result = 1;
-		}
-		return (byte)result != 0;
+		return Module1.GetSharedObject() != null;
 	}
 	/// <summary>
 	/// Reference-counted setup: the first caller creates the shared object and resets the count,

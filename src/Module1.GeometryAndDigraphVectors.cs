@@ -500,16 +500,7 @@ internal partial class Module1
 	[return: MarshalAs(UnmanagedType.U1)]
 	internal unsafe static bool DeformableVertexInfoNotEqual(DeformableVertexInfo* self, DeformableVertexInfo* r)
 	{
-		bool result;
-		if (*(float*)self == *(float*)r && *(float*)((nint)self + 4) == *(float*)((nint)r + 4) && *(float*)((nint)self + 8) == *(float*)((nint)r + 8) && *(float*)((nint)self + 12) == *(float*)((nint)r + 12) && *(float*)((nint)self + 16) == *(float*)((nint)r + 16) && *(float*)((nint)self + 20) == *(float*)((nint)r + 20))
-		{
-			result = false;
-		}
-		else
-		{
-			result = true;
-		}
-		return result;
+		return !(*(float*)self == *(float*)r && *(float*)((nint)self + 4) == *(float*)((nint)r + 4) && *(float*)((nint)self + 8) == *(float*)((nint)r + 8) && *(float*)((nint)self + 12) == *(float*)((nint)r + 12) && *(float*)((nint)self + 16) == *(float*)((nint)r + 16) && *(float*)((nint)self + 20) == *(float*)((nint)r + 20));
 	}
 
 	/// <summary>
@@ -949,16 +940,7 @@ internal partial class Module1
 	[return: MarshalAs(UnmanagedType.U1)]
 	internal unsafe static bool FloatLess(std.kg* self, float* _Left, float* _Right)
 	{
-		int result;
-		if (*_Left < *_Right)
-		{
-			result = 1;
-		}
-		else
-		{
-			result = 0;
-		}
-		return (byte)result != 0;
+		return *_Left < *_Right;
 	}
 
 	/// <summary>

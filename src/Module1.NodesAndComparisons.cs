@@ -492,16 +492,7 @@ internal partial class Module1
     [return: MarshalAs(UnmanagedType.U1)]
     internal static unsafe bool Vector3fEqual(Vector3f* self, Vector3f* rkVector)
     {
-        int equal;
-        if ((double) *(float*) self == (double) *(float*) rkVector && (double) *(float*) ((IntPtr) self + 4) == (double) *(float*) ((IntPtr) rkVector + 4) && (double) *(float*) ((IntPtr) self + 8) == (double) *(float*) ((IntPtr) rkVector + 8))
-        {
-            equal = 1;
-        }
-        else
-        {
-            equal = 0;
-        }
-        return (byte) equal != 0;
+        return *(float*) self == *(float*) rkVector && *(float*) ((IntPtr) self + 4) == *(float*) ((IntPtr) rkVector + 4) && *(float*) ((IntPtr) self + 8) == *(float*) ((IntPtr) rkVector + 8);
     }
     
     internal static unsafe Vector3f* MultiplyVector3fInPlace(Vector3f* self, Vector3f* rkVector)
@@ -588,16 +579,7 @@ internal partial class Module1
     [return: MarshalAs(UnmanagedType.U1)]
     internal static unsafe bool ColorEqual(Color* self, Color* c)
     {
-        int equal;
-        if ((double) *(float*) self == (double) *(float*) c && (double) *(float*) ((IntPtr) self + 4) == (double) *(float*) ((IntPtr) c + 4) && (double) *(float*) ((IntPtr) self + 8) == (double) *(float*) ((IntPtr) c + 8) && (double) *(float*) ((IntPtr) self + 12) == (double) *(float*) ((IntPtr) c + 12))
-        {
-            equal = 1;
-        }
-        else
-        {
-            equal = 0;
-        }
-        return (byte) equal != 0;
+        return *(float*) self == *(float*) c && *(float*) ((IntPtr) self + 4) == *(float*) ((IntPtr) c + 4) && *(float*) ((IntPtr) self + 8) == *(float*) ((IntPtr) c + 8) && *(float*) ((IntPtr) self + 12) == *(float*) ((IntPtr) c + 12);
     }
     
     /// <summary>
@@ -607,16 +589,7 @@ internal partial class Module1
     [return: MarshalAs(UnmanagedType.U1)]
     internal static unsafe bool MaterialEqual(Material* self, Material* r)
     {
-        int equal;
-        if (ColorEqual((Color*) self, (Color*) r) && ColorEqual((Color*) ((IntPtr) self + 16), (Color*) ((IntPtr) r + 16)) && ColorEqual((Color*) ((IntPtr) self + 32), (Color*) ((IntPtr) r + 32)) && ColorEqual((Color*) ((IntPtr) self + 48), (Color*) ((IntPtr) r + 48)) && (double) *(float*) ((IntPtr) self + 64) == (double) *(float*) ((IntPtr) r + 64) && bys((std.at*) ((IntPtr) self + 68), (std.at*) ((IntPtr) r + 68)))
-        {
-            equal = 1;
-        }
-        else
-        {
-            equal = 0;
-        }
-        return (byte) equal != 0;
+        return ColorEqual((Color*) self, (Color*) r) && ColorEqual((Color*) ((IntPtr) self + 16), (Color*) ((IntPtr) r + 16)) && ColorEqual((Color*) ((IntPtr) self + 32), (Color*) ((IntPtr) r + 32)) && ColorEqual((Color*) ((IntPtr) self + 48), (Color*) ((IntPtr) r + 48)) && *(float*) ((IntPtr) self + 64) == *(float*) ((IntPtr) r + 64) && bys((std.at*) ((IntPtr) self + 68), (std.at*) ((IntPtr) r + 68));
     }
     
     /// <summary>
@@ -752,16 +725,7 @@ internal partial class Module1
     [return: MarshalAs(UnmanagedType.U1)]
     internal static unsafe bool EdgeTripleEqual(EdgeTriple* self, EdgeTriple* r)
     {
-        int equal;
-        if (ObjVertexEqual((ObjVertex*) self, (ObjVertex*) r) && ObjVertexEqual((ObjVertex*) ((IntPtr) self + 28), (ObjVertex*) ((IntPtr) r + 28)) && *(int*) ((IntPtr) self + 56) == *(int*) ((IntPtr) r + 56))
-        {
-            equal = 1;
-        }
-        else
-        {
-            equal = 0;
-        }
-        return (byte) equal != 0;
+        return ObjVertexEqual((ObjVertex*) self, (ObjVertex*) r) && ObjVertexEqual((ObjVertex*) ((IntPtr) self + 28), (ObjVertex*) ((IntPtr) r + 28)) && *(int*) ((IntPtr) self + 56) == *(int*) ((IntPtr) r + 56);
     }
     
     internal static unsafe EdgeTriple* InitEdgeTriple(
